@@ -21,6 +21,14 @@ Public Class PrintCommandHandler
     End Sub
 
     Private Sub UpdatePrintCount()
+        If Params.PrintCountTable = "" Or Params.PrintCountCriteria = "" Then Return
+        Dim Con As IDbConnection = Util.GetConnection()
+        Con.Open()
+        Try
+            Util.Update(Params.PrintCountTable, "PrintCount=PrintCount+1", Con, Nothing, Params.PrintCountCriteria, Nothing)
+        Finally
+            Con.Close()
+        End Try
     End Sub
 
     ''' <summary>

@@ -22,11 +22,11 @@ Public Class RepPrintUtil
             If reportid = 277 Then 'Consignee bill
                 RepPrintUtility = New RepPrintUtility(ParamColl, reportid, selectmode, SettingName, PrintMode, PrinterName, _
                                                       WithPreview, PrintCntCriteria, TCon, sprparams1, sprparams2, sprparams3, _
-                                                      "", SelectedBillPrint)
+                                                      StrXml, SelectedBillPrint)
             Else
                 RepPrintUtility = New RepPrintUtility(ParamColl, reportid, selectmode, SettingName, PrintMode, PrinterName, _
                                                       WithPreview, PrintCntCriteria, TCon, sprparams1, sprparams2, sprparams3, _
-                                                      "")
+                                                      StrXml)
             End If
             ' These reports need sprparams1 with the month in row 0, column 1. Without it the call
             ' fails and the Catch below shows the error.

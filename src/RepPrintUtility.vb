@@ -165,6 +165,7 @@ Public Class RepPrintUtility
                 Rep.Params.Parameters.Add(New MyParameter(Param.ParameterName, Param.parameterValue))
             Next
             Rep.Params.PrintCountCriteria = PrintCntCriteria
+            Rep.Params.PrintCountTable = RptPrintMaster.PrintCountTable
             ' DsPrint is passed ByRef and filled there; it holds nothing before this call.
             SetAllInfoToReport(Rep, DsPrint, TCon, RptPrintMaster)
 
@@ -189,6 +190,7 @@ Public Class RepPrintUtility
 
             If WithPreview Then
                 Rep.PrintingSystem.SetCommandVisibility(CType(24, PrintingSystemCommand), CommandVisibility.None)
+                Rep.PrintingSystem.AddCommandHandler(New PrintCommandHandler(Rep.Params))
                 Rep.ShowPreview()
                 ' Application.Run with an ApplicationContext that has no main form keeps a
                 ' message loop running on this thread so the preview window stays responsive.
@@ -346,7 +348,6 @@ Public Class RepPrintUtility
             Else
                 DsPrint = Util.GetDataSet4SP(Rep.Params.StoredProcedureName, Rep.Params.Parameters, TCon, Nothing)
             End If
-            DsPrint = Util.GetDataSet4SP(Rep.Params.StoredProcedureName, Rep.Params.Parameters, TCon, Nothing)
             If Reportid = 277 Then
                 ' Bill numbers are compared as exact strings. "101,102" keeps bnumber 101 and
                 ' 102, but "101, 102" keeps only 101 because of the space. An empty selection
@@ -376,8 +377,6 @@ Public Class RepPrintUtility
 
 
                 Next
-            Else
-                DsPrint = Util.GetDataSet4SP(Rep.Params.StoredProcedureName, Rep.Params.Parameters, TCon, Nothing)
             End If
 
             ' Reports 522 and 549 keep the procedure's first table unfiltered and in place.

@@ -48,7 +48,7 @@ Partial Public Class ReportsPrintSettings
     Private Sub ImportSelectedFile()
         Dim ObjCmd As IDbCommand
         Dim ObjDa As IDbDataAdapter
-        Dim ObjCb As SqlCommandBuilder
+        Dim ObjCb As System.Data.Common.DbCommandBuilder
         Dim Dsgn As DataSet
         Dim cnt As Short
         Dim counter As Short
@@ -96,7 +96,7 @@ Partial Public Class ReportsPrintSettings
                 ' The duplicate check runs on the same connection and transaction as the later
                 ' deletes and inserts. Single quotes in the name are doubled for the SQL literal.
                 dsExists = Fennoren.Win.DShopaid.Helper.Util.GetDataSet4Query("Select * From reportssprintsettingscustomized" & _
-                                                        " Where Reportid=" & ImportReportID & " and SettingName = '" & Replace(SettingName, "'", "''") & "'", CType(Con, SqlConnection), CType(trn, SqlTransaction))
+                                                        " Where Reportid=" & ImportReportID & " and SettingName = '" & Replace(SettingName, "'", "''") & "'", Con, trn)
                 If dsExists.Tables.Count > 0 Then
                     If dsExists.Tables(0).Rows.Count > 0 Then
                         ' A null IsDefault counts as not default. Only IsDefault = 1 blocks
@@ -174,7 +174,7 @@ Partial Public Class ReportsPrintSettings
                     Dsgn.Tables(0).Rows(0).Item("SettingNo") = SettingNo
                     ' The command builder derives the INSERT from the select above. Rows loaded by
                     ' ReadXml are new rows, so Update inserts them inside the open transaction.
-                    ObjCb = New SqlCommandBuilder(ObjDa)
+                    ObjCb = Fennoren.Win.DShopaid.Helper.Util.GetCommandBuilder(ObjDa)
                     ObjDa.Update(Dsgn)
                 Next
                 ' Commit happens only after both tables are written. Any failure before this point
@@ -237,7 +237,7 @@ Partial Public Class ReportsPrintSettings
                 Dim strFileName As String
                 ' The last path segment becomes the file name stem. A drive root such as "C:\"
                 ' splits to an empty last segment, so nothing is loaded.
-                Arr = Split(BasePath, "\")
+                Arr = Split(Replace(BasePath, "/", "\"), "\")
                 strFileName = Arr(UBound(Arr))
                 If strFileName <> "" Then
                     LastImportFilePath = BasePath

@@ -181,7 +181,7 @@ Partial Public Class ReportsPrintSettings
             With celll1
 
                 .Height = 20
-                .Height = 780
+                .Width = 780
                 .Text = strHead
                 If Val(ds1.Tables(0).Rows(Optioncol).Item("Alignment")) = 0 Then
                     .TextAlignment = DevExpress.XtraPrinting.TextAlignment.MiddleLeft

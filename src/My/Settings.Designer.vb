@@ -43,6 +43,55 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("localhost")> _
+        Public ReadOnly Property ServerIP() As String
+            Get
+                Return CType(Me("ServerIP"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("deve")> _
+        Public ReadOnly Property Database() As String
+            Get
+                Return CType(Me("Database"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("report")> _
+        Public ReadOnly Property DbUser() As String
+            Get
+                Return CType(Me("DbUser"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("report")> _
+        Public ReadOnly Property DbPassword() As String
+            Get
+                Return CType(Me("DbPassword"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("101")> _
+        Public ReadOnly Property ReportId() As Integer
+            Get
+                Return CType(Me("ReportId"), Integer)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("S")> _
+        Public ReadOnly Property SelectMode() As String
+            Get
+                Return CType(Me("SelectMode"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("FromDate=2026-01-01;ToDate=2026-12-31")> _
+        Public ReadOnly Property ReportParams() As String
+            Get
+                Return CType(Me("ReportParams"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 

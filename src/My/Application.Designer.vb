@@ -1,0 +1,10 @@
+Namespace My
+    Partial Friend Class MyApplication
+        Public Sub New()
+            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
+        End Sub
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.Fennoren.Win.Dshopaid.WindowsReportDesigner.My.Forms.MDIParent1
+        End Sub
+    End Class
+End Namespace
