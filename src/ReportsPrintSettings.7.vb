@@ -280,7 +280,7 @@ AddParam:
             SettingValues(UBound(SettingValues)) = "Add New"
             SettingData(UBound(SettingData)) = 0
             Dim Combo As New FarPoint.Win.Spread.CellType.ComboBoxCellType
-            Combo.EditorValue = FarPoint.Win.Spread.CellType.EditorValue.Index
+            Combo.EditorValue = FarPoint.Win.Spread.CellType.EditorValue.ItemData
             Combo.Editable = True
             Combo.Items = SettingValues
             Combo.ItemData = SettingData

@@ -1,5 +1,4 @@
-' Stand-in for the maker's data library (Fennoren.DShopaid.Data4Sql): one class per table that loads the
-' row its criteria name (or throws its NotFound exception), starts a new row, and inserts or updates it.
+' Stand-in for the maker's data library: one row of a table loaded by criteria or new, written back by Update.
 Imports MySqlConnector
 Imports Fennoren.Win.DShopaid.Helper
 
@@ -196,7 +195,7 @@ Namespace Fennoren.DShopaid.Data4Sql
         ''' <summary>The highest setting number of the report and select mode, 0 when it has none.</summary>
         Public Shared Function GetLastSettingNo(ByVal Reportid As Integer, ByVal Selectmode As String, ByVal Con As IDbConnection, ByVal Trans As IDbTransaction) As Integer
             Dim Cmd As New MySqlCommand("Select Coalesce(Max(SettingNo), 0) From reportssprintsettingscustomized Where Reportid = @Reportid And Selectmode = @Selectmode",
-                                        DirectCast(Con, MySqlConnection), DirectCast(Trans, MySqlTransaction))
+                                        DirectCast(If(Con, Util.UserCon), MySqlConnection), DirectCast(Trans, MySqlTransaction))
             Cmd.Parameters.AddWithValue("@Reportid", Reportid)
             Cmd.Parameters.AddWithValue("@Selectmode", Selectmode)
             Return CInt(Cmd.ExecuteScalar())
@@ -261,6 +260,16 @@ Namespace Fennoren.DShopaid.Data4Sql
         Public Sub New(ByVal Criteria As String, ByVal Con As IDbConnection, ByVal Trans As IDbTransaction, ByVal Lock As Boolean)
             MyBase.New("reportaction", {"Reportid", "Selectmode"}, Criteria, Con, Trans)
         End Sub
+        Public ReadOnly Property Reportid As Object
+            Get
+                Return Item("Reportid")
+            End Get
+        End Property
+        Public ReadOnly Property Selectmode As Object
+            Get
+                Return Item("Selectmode")
+            End Get
+        End Property
         Public ReadOnly Property ProcName As Object
             Get
                 Return Item("ProcName")

@@ -1,5 +1,4 @@
-' Stand-in for the maker's helper library (Fennoren.Win.DShopaid.Helper): connection, queries, options,
-' organisation, formatting and grid helpers, doing the real work against MariaDB through MySqlConnector.
+' Stand-in for the maker's helper library, working against MariaDB: only the members this program calls.
 Imports System.Data.Common
 Imports System.Text.RegularExpressions
 Imports MySqlConnector
@@ -98,7 +97,7 @@ Namespace Fennoren.Win.DShopaid.Helper
         ''' <summary>A new, closed connection to the database that ServerIP and Database name.</summary>
         Public Shared Function GetConnection() As IDbConnection
             Return New MySqlConnection("Server=" & ServerIP & ";Database=" & Database & ";User ID=" & DbUser & ";Password=" & DbPassword &
-                ";SslMode=None;AllowUserVariables=True;ConvertZeroDateTime=True;TreatTinyAsBoolean=False")
+                ";SslMode=None;AllowUserVariables=True;ConvertZeroDateTime=True;AllowZeroDateTime=False;TreatTinyAsBoolean=False")
         End Function
 
         Public Shared Function GetCommand() As IDbCommand

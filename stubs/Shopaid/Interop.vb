@@ -1,5 +1,4 @@
-' Stand-ins for the COM library MSXML2 (over System.Xml) and for WsPrinting's text printing
-' (over System.Drawing.Printing): only the members this program calls.
+' Stand-ins for MSXML2 (over System.Xml) and WsPrinting's text printing (over System.Drawing.Printing): only the members this program calls.
 Imports System.Drawing.Printing
 Imports System.Xml
 
@@ -46,6 +45,7 @@ Namespace WsPrinting
             Dim Lines As New Queue(Of String)(IO.File.ReadAllLines(FileName, Text.Encoding.GetEncoding(1252)))
             Using Doc As New PrintDocument, Font As New Font(FontFamily.GenericMonospace, 10)
                 If PrinterName <> "" Then Doc.PrinterSettings.PrinterName = PrinterName
+                Doc.DocumentName = IO.Path.GetFileName(FileName)
                 AddHandler Doc.PrintPage, Sub(Sender As Object, E As PrintPageEventArgs)
                                               Dim Y As Single = E.MarginBounds.Top
                                               While Lines.Count > 0 AndAlso Y + Font.GetHeight(E.Graphics) <= E.MarginBounds.Bottom

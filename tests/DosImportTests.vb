@@ -1,0 +1,31 @@
+Imports Fennoren.Win.Dshopaid.WindowsReportDesigner
+Imports FarPoint.Win.Spread
+
+''' <summary>Job 12: a setting built from the report's DOS layout.</summary>
+Public Class DosImportTests
+    Inherits WindowFixture
+
+    Private Sub ImportFromDos(ByVal Name As String, ByVal GroupByArea As Boolean)
+        OpenSettings()
+        Harness.Ui(Sub() DirectCast(Harness.Member(Settings, "TabControl1"), DevExpress.XtraTab.XtraTabControl).SelectedTabPageIndex = 4)
+        Harness.Ui(Sub()
+                       Dim Groups As SheetView = Sheet("sprGrp")
+                       Assert.Equal("Area", Groups.Cells(0, 1).Text)
+                       Groups.Cells(0, 0).Value = GroupByArea
+                       Sheet("sprImportDos").Cells(1, 1).Text = Name
+                   End Sub)
+        Run("sprImportDos_ButtonClicked", Nothing, New EditorNotifyEventArgs(Nothing, Nothing, 2, 0))
+    End Sub
+
+    <Fact>
+    Public Sub ImportFromDosStoresANewSettingWithItsLayout()
+        ImportFromDos("From Dos", True)
+        Console.WriteLine(String.Join(vbLf & "MSG: ", Harness.Messages))
+        Assert.Contains("Settings have been saved successfully", Harness.Messages)
+        Dim Design As String = Harness.Query("Select Design From reportsprintdesigncustomized Join reportssprintsettingscustomized Using (Reportid, Selectmode, SettingNo) Where SettingName = 'From Dos'").Rows(0)(0).ToString
+        Assert.Contains("Grand Total", Design)
+        Assert.Contains("Sub Total", Design)
+        Assert.Contains("1 Detail Section.Amount", Design)
+        IO.File.WriteAllText("/tmp/dos-design.txt", Design)
+    End Sub
+End Class

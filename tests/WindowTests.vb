@@ -1,0 +1,76 @@
+Imports Fennoren.Win.Dshopaid.WindowsReportDesigner
+Imports FarPoint.Win.Spread
+Imports FarPoint.Win.Spread.CellType
+
+''' <summary>The main window, started as the program starts it, and the settings window it opens.</summary>
+Public MustInherit Class WindowFixture
+    Implements IDisposable
+
+    Protected ReadOnly Main As MDIParent1
+    Protected StateAfterLoad As FormWindowState
+    Protected Settings As ReportsPrintSettings
+
+    Public Sub New()
+        Harness.ResetDatabase()
+        Main = Harness.Ui(Function()
+                              Dim F As New MDIParent1
+                              AddHandler F.Load, Sub() StateAfterLoad = F.WindowState
+                              F.Show()
+                              Return F
+                          End Function)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Harness.Answers.Clear()
+        Harness.Ui(Sub() Main.Close())
+    End Sub
+
+    Protected Function OpenSettings() As ReportsPrintSettings
+        Harness.Ui(Sub() DirectCast(Harness.Member(Main, "MenuItem2"), MenuItem).PerformClick())
+        Settings = Harness.Ui(Function() DirectCast(Main.MdiChildren(0), ReportsPrintSettings))
+        Return Settings
+    End Function
+
+    Protected Function Sheet(ByVal Name As String) As SheetView
+        Return DirectCast(Harness.Member(Settings, Name), FpSpread).ActiveSheet
+    End Function
+
+    ''' <summary>Calls a handler or method of the settings window on the UI thread.</summary>
+    Protected Function Run(ByVal Name As String, ParamArray Args() As Object) As Object
+        Return Harness.Ui(Function() Harness.Member(Settings, Name, Args))
+    End Function
+End Class
+
+''' <summary>Jobs 1 to 4 and 13: start, Windows Print, choosing settings and papers, exit.</summary>
+Public Class WindowTests
+    Inherits WindowFixture
+
+    <Fact>
+    Public Sub MainWindowOpensMaximizedWithTheOrganisation()
+        Assert.Equal("Sample Traders", Util.OrgName)
+        Assert.Equal(FormWindowState.Maximized, StateAfterLoad)
+    End Sub
+
+    <Fact>
+    Public Sub WindowsPrintShowsTheReportItsPapersAndItsSettings()
+        OpenSettings()
+        Harness.Ui(Sub()
+                       Dim M As SheetView = Sheet("SpModule"), P As SheetView = Sheet("spPageSettings")
+                       Assert.Equal("Sales Register", M.Cells(0, 1).Text)
+                       Dim Papers As ComboBoxCellType = DirectCast(P.Cells(0, 1).CellType, ComboBoxCellType)
+                       Assert.Equal("Custom", Papers.Items(0))
+                       Assert.True(Papers.Items.Length > 1)
+                       Assert.Equal("A4", P.Cells(0, 1).Text)
+                       Dim A4 As Drawing.Printing.PaperSize = New Drawing.Printing.PrinterSettings().PaperSizes.Cast(Of Drawing.Printing.PaperSize).First(Function(S) S.PaperName = "A4")
+                       Assert.Equal(CStr(A4.Height / 100), P.Cells(1, 1).Text)
+                       Assert.Equal(CStr(A4.Width / 100), P.Cells(2, 1).Text)
+                       Assert.Equal("Portrait", P.Cells(3, 1).Text)
+                       Dim List As ComboBoxCellType = DirectCast(M.Cells(1, 1).CellType, ComboBoxCellType)
+                       Assert.Equal("Add New", List.Items(List.Items.Length - 1))
+                       Assert.Equal("Standard", M.Cells(1, 1).Text)
+                       Assert.Equal("Sales for the year", Sheet("SpHeaderMessage").Cells(0, 0).Text)
+                       Assert.True(DirectCast(Harness.Member(Settings, "chkDefault"), DevExpress.XtraEditors.CheckEdit).Checked)
+                   End Sub)
+        Assert.Empty(Harness.Messages)
+    End Sub
+End Class
