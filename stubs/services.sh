@@ -43,7 +43,11 @@ ready() { lpstat -r 2>/dev/null | grep -qx 'scheduler is running'; }
 ready || /usr/sbin/cupsd
 for i in $(seq 30); do ready && break; sleep 1; done
 ready || { echo "CUPS did not start" >&2; exit 1; }
-msg=$(lpadmin -p PDF -E -v cups-pdf:/ -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd 2>&1) || { echo "$msg" >&2; exit 1; }
+# The PDF printer lists its named papers only: without the PPD's custom page size, "Custom" stays the
+# settings window's own entry and is not a printer paper.
+sed -e '/^\*VariablePaperSize/d; /^\*MaxMedia/d; /^\*ParamCustomPageSize/d; /AnySetup \*CustomPageSize/d' \
+    -e '/^\*CustomPageSize True/,/^\*End/d' /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd > /etc/cups/ppd-pdf-named-papers.ppd
+msg=$(lpadmin -p PDF -E -v cups-pdf:/ -P /etc/cups/ppd-pdf-named-papers.ppd 2>&1) || { echo "$msg" >&2; exit 1; }
 lpadmin -d PDF
 out=$(sed -n 's/^Out[[:space:]]*//p' /etc/cups/cups-pdf.conf)   # cups-pdf's output dir per printing user
 out=${out:-/var/spool/cups-pdf/\${USER\}}; out=${out//\$\{HOME\}/\$HOME}

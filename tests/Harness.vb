@@ -58,7 +58,8 @@ Public Class Harness
     Public Shared Function Query(ByVal Sql As String) As DataTable
         Using Con As IDbConnection = Util.GetConnection()
             Con.Open()
-            Return Util.GetDataSet4Query(Sql, Con, Nothing).Tables(0)
+            Dim Ds As DataSet = Util.GetDataSet4Query(Sql, Con, Nothing)
+            Return If(Ds.Tables.Count > 0, Ds.Tables(0), Nothing)
         End Using
     End Function
 
@@ -112,3 +113,23 @@ Public Class Harness
         Throw New MissingMemberException(Name)
     End Function
 End Class
+
+''' <summary>What a user does in a modal window that the program opens.</summary>
+Public Module Dialogs
+    Public Function Controls(Of T As Control)(ByVal Parent As Control) As List(Of T)
+        Dim Found As New List(Of T)
+        For Each C As Control In Parent.Controls
+            If TypeOf C Is T Then Found.Add(DirectCast(C, T))
+            Found.AddRange(Controls(Of T)(C))
+        Next
+        Return Found
+    End Function
+
+    ''' <summary>Types the text into the dialog's text box and presses OK.</summary>
+    Public Sub AnswerText(ByVal Text As String)
+        Harness.WhenModal(Sub(F)
+                              Controls(Of TextBox)(F)(0).Text = Text
+                              Controls(Of Button)(F).First(Function(B) B.Text.Replace("&", "") = "OK").PerformClick()
+                          End Sub)
+    End Sub
+End Module

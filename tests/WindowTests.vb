@@ -73,4 +73,54 @@ Public Class WindowTests
                    End Sub)
         Assert.Empty(Harness.Messages)
     End Sub
+
+    Private Sub ChooseSetting(ByVal Name As String)
+        Harness.Ui(Sub() Sheet("SpModule").Cells(1, 1).Text = Name)
+        Run("SpModule_ComboCloseUp", Nothing, New EditorNotifyEventArgs(Nothing, Nothing, 1, 1))
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingASettingLoadsItAndAddNewResetsTheWindow()
+        OpenSettings()
+        ChooseSetting("Add New")
+        Assert.Equal("", Harness.Ui(Function() Sheet("SpHeaderMessage").Cells(0, 0).Text))
+        Assert.False(Harness.Ui(Function() DirectCast(Harness.Member(Settings, "chkDefault"), DevExpress.XtraEditors.CheckEdit).Checked))
+        ChooseSetting("Standard")
+        Assert.Equal("Sales for the year", Harness.Ui(Function() Sheet("SpHeaderMessage").Cells(0, 0).Text))
+        Assert.Equal("Thank you", Harness.Ui(Function() Sheet("SpFooterMessage").Cells(0, 0).Text))
+        Assert.Equal("Report Print Design - Standard", Harness.Ui(Function() Settings.Text))
+        Assert.Empty(Harness.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub ChangingThePaperFillsAndLocksItsSizeButCustomLeavesItOpen()
+        OpenSettings()
+        Dim A5 As Drawing.Printing.PaperSize = New Drawing.Printing.PrinterSettings().PaperSizes.Cast(Of Drawing.Printing.PaperSize).First(Function(S) S.PaperName = "A5")
+        For Each Paper As String In {"A5", "Custom"}
+            Harness.Ui(Sub() Sheet("spPageSettings").Cells(0, 1).Text = Paper)
+            Run("spPageSettings_Change", Nothing, New ChangeEventArgs(Nothing, 0, 1))
+            Harness.Ui(Sub()
+                           Dim P As SheetView = Sheet("spPageSettings")
+                           If Paper = "A5" Then
+                               Assert.Equal(CStr(A5.Height / 100), P.Cells(1, 1).Text)
+                               Assert.Equal(CStr(A5.Width / 100), P.Cells(2, 1).Text)
+                           End If
+                           Assert.Equal(Paper = "A5", P.Cells(1, 1).Locked)
+                           Assert.Equal(Paper = "A5", P.Cells(2, 1).Locked)
+                       End Sub)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ExitAsksFirst()
+        OpenSettings()
+        Dim ExitButton As ToolBarButton = Harness.Ui(Function() DirectCast(Harness.Member(Settings, "tButExit"), ToolBarButton))
+        Harness.Answers.Enqueue(DialogResult.No)
+        Run("ToolBar1_ButtonClick", Nothing, New ToolBarButtonClickEventArgs(ExitButton))
+        Assert.Contains("Do You Want To Exit From The Design?", Harness.Messages)
+        Assert.False(Harness.Ui(Function() Settings.IsDisposed))
+        Harness.Answers.Enqueue(DialogResult.Yes)
+        Run("ToolBar1_ButtonClick", Nothing, New ToolBarButtonClickEventArgs(ExitButton))
+        Assert.True(Harness.Ui(Function() Settings.IsDisposed))
+    End Sub
 End Class
