@@ -921,6 +921,7 @@ Partial Class ReportsPrintSettings
         '
         'tButDelete
         '
+        Me.tButDelete.Enabled = False
         Me.tButDelete.ImageIndex = 6
         Me.tButDelete.Name = "tButDelete"
         Me.tButDelete.Text = "Delete"
