@@ -27,7 +27,7 @@ Public Class ReportsPrintDesigner
     Dim GrpSno As Integer = 1
     Dim DetailUsedHeight As Double
     Dim RollPaper As Boolean
-    Private WinUtility As RepPrintUtility
+    Friend WinUtility As RepPrintUtility
     Dim GrpHeaderBnd As GroupHeaderBand
     Dim lastCategory As String = ""
     Dim pageNumber As Integer = 0

@@ -40,6 +40,8 @@ Partial Public Class ReportsPrintSettings
             Rep.Params.HeaderMessages = Me.GetHeaderMessageInfo
             Rep.Params.FooterMessages = Me.GetFooterMessageInfo
             Rep.Params.InputDefaultParameters = DefaultParams
+            ' The report refetches its data through this window's utility, which holds the parameter sheets.
+            Rep.WinUtility = RepUtility
             '****************************************************
             Rep.Parameters.Clear()
             ' For a stored procedure, SP_Help returns the parameter list as its second result set.

@@ -44,7 +44,7 @@ Partial Public Class ReportsPrintSettings
             'if not to changel, parenth condition object validation is done
 
             DefaultParams = New MyParameterCollection
-            InputParams = New MyParameterCollection
+            InputParams = If(ReportParams, New MyParameterCollection)
             AllParams = New MyParameterCollection
 
             ' In VB a Nothing string also equals "", so a missing procedure name exits here after

@@ -1,0 +1,89 @@
+Imports Fennoren.Win.Dshopaid.WindowsReportDesigner
+Imports Fennoren.DShopaid.Data4Sql
+Imports FarPoint.Win.Spread
+Imports DevExpress.XtraReports.UI
+Imports DevExpress.XtraReports.UserDesigner
+
+''' <summary>Jobs 7 and 15: preview and the rules printing rests on.</summary>
+Public Class PrintTests
+    Inherits WindowFixture
+
+    ''' <summary>The texts laid out on the report's pages.</summary>
+    Public Shared Function Texts(ByVal Rep As XtraReport) As List(Of String)
+        Dim All As New List(Of String)
+        For Each P As DevExpress.XtraPrinting.Page In Rep.PrintingSystem.Pages
+            For Each Item As Object In DirectCast(Harness.Member(P, "Items"), IEnumerable)
+                All.Add(CStr(Harness.Member(Item, "Text")))
+            Next
+        Next
+        Return All
+    End Function
+
+    <Fact>
+    Public Sub PreviewShowsTheReportOnItsPaperWithItsData()
+        OpenSettings()
+        Dim Shown As List(Of String) = Nothing, Page As DevExpress.XtraPrinting.Page = Nothing
+        Harness.WhenModal(Sub(F)
+                              Dim Rep As XtraReport = DirectCast(Harness.Member(Settings, "Rep"), XtraReport)
+                              Shown = Texts(Rep) : Page = Rep.PrintingSystem.Pages(0)
+                              F.Close()
+                          End Sub)
+        Dim B As ToolBarButton = Harness.Ui(Function() DirectCast(Harness.Member(Settings, "tButPreview"), ToolBarButton))
+        Run("ToolBar1_ButtonClick", Nothing, New ToolBarButtonClickEventArgs(B))
+        Assert.Contains("Anand Stores", Shown)
+        Assert.Contains("Sales Register   between  From Date 01/01/26  To Date 31/12/26", Shown)
+        Assert.Contains("Sub Total", Shown)
+        Assert.Contains("16282.49", Shown)
+        Assert.Contains("1 / 1", Shown)
+        Assert.Equal(827, Page.Width)
+        Assert.Empty(Harness.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub ParametersSubmittedInTheDesignersPreviewFetchTheDataAgain()
+        OpenSettings()
+        Dim Shown As List(Of String) = Nothing
+        Harness.WhenModal(Sub(Designer)
+                              Harness.WhenModal(Sub(Preview)
+                                                    Dim Dates As List(Of DateTimePicker) = Controls(Of DateTimePicker)(Preview)
+                                                    Dates(0).Value = #6/1/2026# : Dates(1).Value = #12/31/2026#
+                                                    Controls(Of Button)(Preview).First(Function(X) X.Text = "Submit").PerformClick()
+                                                    Shown = Texts(DirectCast(Designer, XRDesignFormEx).DesignPanel.Report)
+                                                    Preview.Close()
+                                                End Sub)
+                              DirectCast(Designer, XRDesignFormEx).DesignPanel.ExecCommand(ReportCommand.ShowPreviewTab)
+                              Designer.Close()
+                          End Sub)
+        Run("BtnOpenDesign_Click", Nothing, EventArgs.Empty)
+        Assert.Contains("Green Valley", Shown)
+        Assert.DoesNotContain("Anand Stores", Shown)
+        Assert.Empty(Harness.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub RowsAreNumberedAmountsWrittenInWordsAndRollPaperSizedToItsRows()
+        Dim Rep As ReportsPrintDesigner = Harness.Ui(Function() New ReportsPrintDesigner)
+        Dim Data As New DataSet, Table As DataTable = Data.Tables.Add("1 Detail Section")
+        Table.Columns.Add("Area") : Table.Columns.Add("Amount", GetType(Decimal))
+        Table.Columns.Add("Sno", GetType(Short)) : Table.Columns.Add("GrpSno", GetType(Short))
+        For Each Row As Object() In {New Object() {"East", 100D}, New Object() {"East", 20.5D}, New Object() {"West", 3D}}
+            Table.Rows.Add(Row(0), Row(1), 0, 0)
+        Next
+        Dim Group As New GroupHeaderBand With {.Height = 30}
+        Group.GroupFields.Add(New GroupField With {.FieldName = "Area"})
+        Dim Detail As New DetailBand With {.Height = 25}
+        For Each Column As String In {"Sno", "GrpSno", "Amount"}
+            Dim Label As New XRLabel With {.Width = 200}
+            Label.DataBindings.Add("Text", Data, "1 Detail Section." & Column, If(Column = "Amount", "{0:WORD}", ""))
+            Detail.Controls.Add(Label)
+        Next
+        Rep.Bands.Add(Group) : Rep.Bands.Add(Detail)
+        Rep.Margins = New Drawing.Printing.Margins(10, 10, 20, 20)
+        Rep.PageSize = New Drawing.Size(827, 0)
+        Rep.Dsprint = Data : Rep.DataSource = Data
+        Harness.Ui(Sub() Rep.CreateDocument())
+        Dim Shown As List(Of String) = Texts(Rep)
+        Assert.Equal({"1", "1", "One Hundred Only", "2", "1", "Twenty and Fifty Paise Only", "3", "2", "Three Only"}, Shown)
+        Assert.Equal(3 * 25 + 30 + 20 + 20, Rep.PageSize.Height)
+    End Sub
+End Class
