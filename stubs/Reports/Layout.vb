@@ -11,7 +11,7 @@ Namespace DevExpress.XtraPrinting
         Friend Items As New List(Of PItem)
         Friend Mark As Watermark
         ''' Draws the page at 1/100 inch units with its top-left at the graphics origin.
-        Public Sub Draw(g As Graphics)
+        Public Sub Draw(g As Graphics, Optional printer As Boolean = False)
             If Mark IsNot Nothing AndAlso Mark.Text <> "" Then
                 Dim st = g.Save()
                 g.TranslateTransform(Width / 2.0F, Height / 2.0F) : g.RotateTransform(-45)
@@ -21,7 +21,7 @@ Namespace DevExpress.XtraPrinting
                 g.Restore(st)
             End If
             For Each it In Items
-                it.Draw(g)
+                it.Draw(g, printer)
             Next
         End Sub
         ''' Renders the page to a bitmap at the given resolution (96 = screen).
@@ -59,7 +59,7 @@ Namespace DevExpress.XtraPrinting
             If Not Wrap Then f.FormatFlags = StringFormatFlags.NoWrap
             Return f
         End Function
-        Sub Draw(g As Graphics)
+        Sub Draw(g As Graphics, printer As Boolean)
             If Not Back.IsEmpty AndAlso Back.A > 0 Then
                 Using b As New SolidBrush(Back) : g.FillRectangle(b, R) : End Using
             End If
@@ -71,7 +71,9 @@ Namespace DevExpress.XtraPrinting
                 If (Borders And BorderSide.Bottom) <> 0 Then g.DrawLine(p, R.Left, R.Bottom, R.Right, R.Bottom)
             End Using
             If Text <> "" Then
-                Using b As New SolidBrush(Fore), f = Format(), wf = Page.WorldFont(Font)
+                ' On a printer the world is 1/100 inch over points (Mono's printer graphics misplaces text in
+                ' other units): the font is sized up to cancel the scale.
+                Using b As New SolidBrush(Fore), f = Format(), wf = If(printer, New Font(Font.FontFamily, Font.SizeInPoints * 100 / 72, Font.Style, GraphicsUnit.Point), Page.WorldFont(Font))
                     g.DrawString(Text, wf, b, New RectangleF(R.X + 2, R.Y, R.Width - 4, R.Height), f)
                 End Using
             End If

@@ -80,9 +80,10 @@ Namespace DevExpress.XtraPrinting
                                                      e.PageSettings.Margins = New Margins(0, 0, 0, 0)
                                                  End Sub
                 AddHandler pd.PrintPage, Sub(s, e)
-                                             Page.Prepare(e.Graphics)
+                                             e.Graphics.PageUnit = GraphicsUnit.Point
+                                             e.Graphics.ScaleTransform(0.72F, 0.72F)
                                              e.Graphics.TranslateTransform(-e.PageSettings.HardMarginX, -e.PageSettings.HardMarginY)
-                                             Pages(i).Draw(e.Graphics)
+                                             Pages(i).Draw(e.Graphics, True)
                                              i += 1
                                              e.HasMorePages = i < Pages.Count
                                          End Sub
