@@ -72,4 +72,60 @@ Public Class FromSettingsTests
         Dim Counts As DataTable = Harness.Query("Select BillNo, PrintCount From salesbills Order By BillNo")
         Assert.Equal({1, 1, 1, 1, 1, 1, 0, 0, 0, 0, 0, 0}, Counts.Rows.Cast(Of DataRow).Select(Function(R) CInt(R("PrintCount"))).ToArray())
     End Sub
+
+    ''' <summary>What WindowsPrint does to fill the report of the given id: SetAllInfoToReport over a bills procedure.</summary>
+    Private Function Arrange(ByVal ReportId As Integer, Optional ByVal Xml As String = "", Optional ByVal Bills As String = "", Optional ByVal Sheet As FpSpread = Nothing) As DataSet
+        Harness.Query("Create Or Replace Procedure dsp_Bills(FromDate DATETIME, ToDate DATETIME) Select BillNo As bnumber, Customer, Amount From salesbills Where BillDate Between FromDate And ToDate Order By BillNo")
+        Dim Printing As New RepPrintUtility(Params, ReportId, "S", "Standard", WINPRINTMODE.ORIGINAL, "PDF", False, "", Nothing, If(Sheet, ParamSheet("2026-01-01", "2026-12-31")), ParamSheet(), ParamSheet(), Xml, Bills)
+        Dim Rep As ReportsPrintDesigner = Harness.Ui(Function() New ReportsPrintDesigner)
+        Rep.Params = New PrintParams With {.StoredProcedureName = "dsp_Bills", .Parameters = Params, .HeaderMessages = {"", "", ""}, .FooterMessages = {"", "", ""}, .ResultNames = "Detail Section"}
+        Dim Args() As Object = {Rep, Nothing, Util.UserCon, New ReportAction("Reportid=101 And Selectmode='S'", Util.UserCon, Nothing, False), False}
+        Harness.Ui(Sub() Harness.Member(Printing, "SetAllInfoToReport", Args))
+        Assert.Empty(Harness.Messages)
+        Return DirectCast(Args(1), DataSet)
+    End Function
+
+    Private Shared Function Column(ByVal Table As DataTable, ByVal Name As String) As String()
+        Return Table.Rows.Cast(Of DataRow).Select(Function(R) R(Name).ToString).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ConsigneeBillKeepsOnlyTheChosenBills()
+        Assert.Equal({"1", "3", "10"}, Column(Arrange(277, Bills:="1,3,10").Tables("1 Detail Section"), "bnumber"))
+        Assert.Equal(12, Arrange(101, Bills:="1,3,10").Tables("1 Detail Section").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Report295TakesItsDataAsXml()
+        Dim Xml As String = "<NewDataSet><Table><bnumber>99</bnumber><Customer>From Xml</Customer><Amount>5</Amount></Table></NewDataSet>"
+        Assert.Equal({"From Xml"}, Column(Arrange(295, Xml).Tables("1 Detail Section"), "Customer"))
+        Assert.Equal(12, Arrange(295).Tables("1 Detail Section").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Report32RecordsTheChequesPresentedDate()
+        Harness.Query("Insert Into ccheques (TransNo, Receiptdate, ChequeDate, CollectingBankCode, TransactionValidity, collectionstatus) Values ('R1', '2026-03-01', '2026-03-05', '1', 0, 'U'), ('R2', '2026-03-02', '2026-03-06', '1', 0, 'U')")
+        Dim Cheques As New DataSet, Table As DataTable = Cheques.Tables.Add()
+        Table.Columns.Add("Select", GetType(Boolean)) : Table.Columns.Add("Receipt Number") : Table.Columns.Add("IsFaLinked", GetType(Boolean)) : Table.Columns.Add("ReceiptDate", GetType(Date))
+        Table.Rows.Add(True, "R1", False, #3/1/2026#) : Table.Rows.Add(False, "R2", False, #3/2/2026#)
+        Table.Rows.Add(True, "No of Cheques", False, #3/1/2026#) : Table.Rows.Add(True, "Total", False, #3/1/2026#)
+        RepPrintUtility.Dswin = Cheques
+        Dim Sheet As FpSpread = ParamSheet(#3/10/2026#, Nothing, "Main Branch")
+        Sheet.ActiveSheet.Cells(1, 1).Tag = 1
+        Assert.Equal({"R1", "No of Cheques", "Total"}, Column(Arrange(32, Sheet:=Sheet).Tables("1 Detail Section"), "Receipt Number"))
+        Assert.Equal({"R1"}, Column(Harness.Query("Select TransNo From ccheques Where ChequePresentedDate = '2026-03-10'"), "TransNo"))
+        Assert.Equal({"10/03/26"}, Column(Harness.Query("Select * From bankchallanprintinfo"), "ChequePresentedDate"))
+    End Sub
+
+    <Fact>
+    Public Sub MonthReportsGetPreviousMonthCaptions()
+        Assert.Equal("ILastSalesQty", Arrange(296).Tables("6 PrevMonthCaptions").Rows(0)(0))
+        Assert.False(Arrange(101).Tables.Contains("6 PrevMonthCaptions"))
+        RepPrintUtility.month = #6/15/2026#
+        Try
+            Assert.Equal(#5/15/2026#, Arrange(198).Tables("5 MonthInfo").Rows(0)("Last Month1"))
+        Finally
+            RepPrintUtility.month = Nothing
+        End Try
+    End Sub
 End Class
