@@ -6,14 +6,8 @@ Imports DevExpress.XtraReports.UserDesigner
 Public Class SaveTests
     Inherits WindowFixture
 
-    Private Sub ClickToolbar(ByVal Button As String)
-        Dim B As ToolBarButton = Harness.Ui(Function() DirectCast(Harness.Member(Settings, Button), ToolBarButton))
-        Run("ToolBar1_ButtonClick", Nothing, New ToolBarButtonClickEventArgs(B))
-    End Sub
-
     Private Sub TypeSetting(ByVal Name As String)
-        Harness.Ui(Sub() Sheet("SpModule").Cells(1, 1).Text = "Add New")
-        Run("SpModule_ComboCloseUp", Nothing, New EditorNotifyEventArgs(Nothing, Nothing, 1, 1))
+        ChooseSetting("Add New")
         Harness.Ui(Sub() Sheet("SpModule").Cells(1, 1).Text = Name)
     End Sub
 

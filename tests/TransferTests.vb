@@ -7,11 +7,6 @@ Public Class TransferTests
 
     Private ReadOnly Folder As String = "Standard" & Format(Util.GetDate(Nothing, Nothing, ""), "ddMMyy")
 
-    Private Sub ClickToolbar(ByVal Button As String)
-        Dim B As ToolBarButton = Harness.Ui(Function() DirectCast(Harness.Member(Settings, Button), ToolBarButton))
-        Run("ToolBar1_ButtonClick", Nothing, New ToolBarButtonClickEventArgs(B))
-    End Sub
-
     Private Function Count(ByVal Criteria As String) As Integer
         Return Harness.Query("Select * From reportssprintsettingscustomized Where " & Criteria).Rows.Count
     End Function
@@ -20,8 +15,7 @@ Public Class TransferTests
     Private Sub ExportAndSelect(Optional ByVal AsNotDefault As Boolean = False)
         If AsNotDefault Then Harness.Query("Update reportssprintsettingscustomized Set IsDefault = 0")
         OpenSettings()
-        Harness.Ui(Sub() Sheet("SpModule").Cells(1, 1).Text = "Standard")
-        Run("SpModule_ComboCloseUp", Nothing, New EditorNotifyEventArgs(Nothing, Nothing, 1, 1))
+        ChooseSetting("Standard")
         ClickToolbar("tButExport")
         ClickToolbar("tButImport")
         Dim Field As Reflection.FieldInfo = GetType(ReportsPrintSettings).GetField("LastImportFilePath", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)

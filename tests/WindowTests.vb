@@ -39,6 +39,17 @@ Public MustInherit Class WindowFixture
     Protected Function Run(ByVal Name As String, ParamArray Args() As Object) As Object
         Return Harness.Ui(Function() Harness.Member(Settings, Name, Args))
     End Function
+
+    Protected Sub ClickToolbar(ByVal Button As String)
+        Dim B As ToolBarButton = Harness.Ui(Function() DirectCast(Harness.Member(Settings, Button), ToolBarButton))
+        Run("ToolBar1_ButtonClick", Nothing, New ToolBarButtonClickEventArgs(B))
+    End Sub
+
+    ' Chooses or types a setting name in the list, as the combo's close-up hands it on.
+    Protected Sub ChooseSetting(ByVal Name As String)
+        Harness.Ui(Sub() Sheet("SpModule").Cells(1, 1).Text = Name)
+        Run("SpModule_ComboCloseUp", Nothing, New EditorNotifyEventArgs(Nothing, Nothing, 1, 1))
+    End Sub
 End Class
 
 ''' <summary>Jobs 1 to 4 and 13: start, Windows Print, choosing settings and papers, exit.</summary>
@@ -72,11 +83,6 @@ Public Class WindowTests
                        Assert.True(DirectCast(Harness.Member(Settings, "chkDefault"), DevExpress.XtraEditors.CheckEdit).Checked)
                    End Sub)
         Assert.Empty(Harness.Messages)
-    End Sub
-
-    Private Sub ChooseSetting(ByVal Name As String)
-        Harness.Ui(Sub() Sheet("SpModule").Cells(1, 1).Text = Name)
-        Run("SpModule_ComboCloseUp", Nothing, New EditorNotifyEventArgs(Nothing, Nothing, 1, 1))
     End Sub
 
     <Fact>
@@ -114,13 +120,12 @@ Public Class WindowTests
     <Fact>
     Public Sub ExitAsksFirst()
         OpenSettings()
-        Dim ExitButton As ToolBarButton = Harness.Ui(Function() DirectCast(Harness.Member(Settings, "tButExit"), ToolBarButton))
         Harness.Answers.Enqueue(DialogResult.No)
-        Run("ToolBar1_ButtonClick", Nothing, New ToolBarButtonClickEventArgs(ExitButton))
+        ClickToolbar("tButExit")
         Assert.Contains("Do You Want To Exit From The Design?", Harness.Messages)
         Assert.False(Harness.Ui(Function() Settings.IsDisposed))
         Harness.Answers.Enqueue(DialogResult.Yes)
-        Run("ToolBar1_ButtonClick", Nothing, New ToolBarButtonClickEventArgs(ExitButton))
+        ClickToolbar("tButExit")
         Assert.True(Harness.Ui(Function() Settings.IsDisposed))
     End Sub
 End Class

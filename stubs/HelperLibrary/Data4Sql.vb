@@ -78,8 +78,8 @@ Namespace Fennoren.DShopaid.Data4Sql
         End Sub
     End Class
 
-    ''' <summary>The columns shared by the two print settings tables.</summary>
-    Public MustInherit Class SettingRow : Inherits TableRow
+    ''' <summary>A row of a settings or layout table, keyed by report, select mode and setting number.</summary>
+    Public MustInherit Class SettingKeyRow : Inherits TableRow
         Protected Sub New(ByVal Table As String, ByVal Criteria As String, ByVal Con As IDbConnection, ByVal Trans As IDbTransaction)
             MyBase.New(Table, {"Reportid", "Selectmode", "SettingNo"}, Criteria, Con, Trans)
         End Sub
@@ -107,6 +107,13 @@ Namespace Fennoren.DShopaid.Data4Sql
                 Item("SettingNo") = Value
             End Set
         End Property
+    End Class
+
+    ''' <summary>The columns shared by the two print settings tables.</summary>
+    Public MustInherit Class SettingRow : Inherits SettingKeyRow
+        Protected Sub New(ByVal Table As String, ByVal Criteria As String, ByVal Con As IDbConnection, ByVal Trans As IDbTransaction)
+            MyBase.New(Table, Criteria, Con, Trans)
+        End Sub
         Public Property SettingName As Object
             Get
                 Return Item("SettingName")
@@ -203,34 +210,10 @@ Namespace Fennoren.DShopaid.Data4Sql
     End Class
 
     ''' <summary>The columns shared by the two layout tables.</summary>
-    Public MustInherit Class DesignRow : Inherits TableRow
+    Public MustInherit Class DesignRow : Inherits SettingKeyRow
         Protected Sub New(ByVal Table As String, ByVal Criteria As String, ByVal Con As IDbConnection, ByVal Trans As IDbTransaction)
-            MyBase.New(Table, {"Reportid", "Selectmode", "SettingNo"}, Criteria, Con, Trans)
+            MyBase.New(Table, Criteria, Con, Trans)
         End Sub
-        Public Property Reportid As Object
-            Get
-                Return Item("Reportid")
-            End Get
-            Set(ByVal Value As Object)
-                Item("Reportid") = Value
-            End Set
-        End Property
-        Public Property Selectmode As Object
-            Get
-                Return Item("Selectmode")
-            End Get
-            Set(ByVal Value As Object)
-                Item("Selectmode") = Value
-            End Set
-        End Property
-        Public Property SettingNo As Object
-            Get
-                Return Item("SettingNo")
-            End Get
-            Set(ByVal Value As Object)
-                Item("SettingNo") = Value
-            End Set
-        End Property
         Public Property Design As Object
             Get
                 Return Item("Design")
