@@ -20,12 +20,24 @@ Public Class DosImportTests
     <Fact>
     Public Sub ImportFromDosStoresANewSettingWithItsLayout()
         ImportFromDos("From Dos", True)
-        Console.WriteLine(String.Join(vbLf & "MSG: ", Harness.Messages))
         Assert.Contains("Settings have been saved successfully", Harness.Messages)
         Dim Design As String = Harness.Query("Select Design From reportsprintdesigncustomized Join reportssprintsettingscustomized Using (Reportid, Selectmode, SettingNo) Where SettingName = 'From Dos'").Rows(0)(0).ToString
         Assert.Contains("Grand Total", Design)
         Assert.Contains("Sub Total", Design)
         Assert.Contains("1 Detail Section.Amount", Design)
-        IO.File.WriteAllText("/tmp/dos-design.txt", Design)
+    End Sub
+
+    <Fact>
+    Public Sub ImportFromDosRefusesAWideLayoutUnequalListsAndNoName()
+        Harness.Query("Update reportprintinfo Set columnlength = '8|10|34|10|8|12'")
+        ImportFromDos("Too Wide", False)
+        Assert.Contains("Width Exceeds the limit (MaxLimit:78)", Harness.Messages)
+        Harness.Query("Update reportprintinfo Set columnlength = '8|10|24|10|8'")
+        Run("sprImportDos_ButtonClicked", Nothing, New EditorNotifyEventArgs(Nothing, Nothing, 2, 0))
+        Assert.Contains("Selected Setting Not Valid To Convert", Harness.Messages)
+        Harness.Ui(Sub() Sheet("sprImportDos").Cells(1, 1).Text = "")
+        Run("sprImportDos_ButtonClicked", Nothing, New EditorNotifyEventArgs(Nothing, Nothing, 2, 0))
+        Assert.Equal("Enter Valid SettingName to Save", Harness.Messages.Last())
+        Assert.Equal(1, Harness.Query("Select * From reportssprintsettingscustomized").Rows.Count)
     End Sub
 End Class

@@ -88,6 +88,17 @@ Public Class TransferTests
     End Sub
 
     <Fact>
+    Public Sub ExportAndDeleteRefuseWhenNoSettingIsChosen()
+        OpenSettings()
+        ChooseSetting("Add New")
+        ClickToolbar("tButExport")
+        Assert.Equal("Select valid Setting", Harness.Messages.Last())
+        ClickToolbar("tButDelete")
+        Assert.Equal("No Setting Has Been Selected To Delete", Harness.Messages.Last())
+        Assert.Equal(1, Count("1=1"))
+    End Sub
+
+    <Fact>
     Public Sub DeleteButtonFollowsTheOption()
         Harness.Query("Update optionparameters Set OptionValue = '0' Where OptionName = 'Allow To Delete Print Settings'")
         OpenSettings()

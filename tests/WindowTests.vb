@@ -118,6 +118,18 @@ Public Class WindowTests
     End Sub
 
     <Fact>
+    Public Sub WithoutAReportTheWindowAsksForOne()
+        Settings = Harness.Ui(Function()
+                                  Dim F As New ReportsPrintSettings With {.MdiParent = Main}
+                                  F.Show()
+                                  Return F
+                              End Function)
+        Assert.Contains("not found", Harness.Messages(0))
+        ClickToolbar("tButPreview")
+        Assert.Equal("Select the Report to perform", Harness.Messages.Last())
+    End Sub
+
+    <Fact>
     Public Sub ExitAsksFirst()
         OpenSettings()
         Harness.Answers.Enqueue(DialogResult.No)
