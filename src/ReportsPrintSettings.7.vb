@@ -108,6 +108,8 @@ AddParam:
 
                 Rep.ScriptReferences = New String() {"F:\DOTNET2005\Shopaid.Net\reportssprintsettings\bin"}
                 Rep.PrintingSystem.ShowMarginsWarning = False
+                ' The preview's parameter submit rebuilds from this snapshot, as the designer's does from the one taken at its load.
+                ReportsPrintDesigner.SharedParams = Rep.Params.Clone()
                 Rep.CreateDocument()
                 Rep.ShowPreviewDialog()
             End If

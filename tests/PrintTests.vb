@@ -10,25 +10,33 @@ Public Class PrintTests
 
     ''' <summary>The texts laid out on the report's pages.</summary>
     Public Shared Function Texts(ByVal Rep As XtraReport) As List(Of String)
-        Dim All As New List(Of String)
-        For Each P As DevExpress.XtraPrinting.Page In Rep.PrintingSystem.Pages
-            For Each Item As Object In DirectCast(Harness.Member(P, "Items"), IEnumerable)
-                All.Add(CStr(Harness.Member(Item, "Text")))
-            Next
-        Next
-        Return All
+        Return Rep.PrintingSystem.Pages.SelectMany(AddressOf PageTexts).ToList()
+    End Function
+
+    Public Shared Function PageTexts(ByVal P As DevExpress.XtraPrinting.Page) As IEnumerable(Of String)
+        Return DirectCast(Harness.Member(P, "Items"), IEnumerable).Cast(Of Object).Select(Function(Item) CStr(Harness.Member(Item, "Text")))
+    End Function
+
+    ''' <summary>Previews from the settings window, submitting dates that cover the sample's bills.</summary>
+    Private Function Preview() As XtraReport
+        Dim Rep As XtraReport = Nothing
+        Harness.WhenModal(Sub(F)
+                              Rep = DirectCast(Harness.Member(Settings, "Rep"), XtraReport)
+                              Assert.Empty(Rep.PrintingSystem.Pages)
+                              Dim Dates As List(Of DateTimePicker) = Controls(Of DateTimePicker)(F)
+                              Dates(0).Value = #1/1/2026# : Dates(1).Value = #12/31/2026#
+                              Controls(Of Button)(F).First(Function(X) X.Text = "Submit").PerformClick()
+                              F.Close()
+                          End Sub)
+        ClickToolbar("tButPreview")
+        Return Rep
     End Function
 
     <Fact>
     Public Sub PreviewShowsTheReportOnItsPaperWithItsData()
         OpenSettings()
-        Dim Shown As List(Of String) = Nothing, Page As DevExpress.XtraPrinting.Page = Nothing
-        Harness.WhenModal(Sub(F)
-                              Dim Rep As XtraReport = DirectCast(Harness.Member(Settings, "Rep"), XtraReport)
-                              Shown = Texts(Rep) : Page = Rep.PrintingSystem.Pages(0)
-                              F.Close()
-                          End Sub)
-        ClickToolbar("tButPreview")
+        Dim Rep As XtraReport = Preview()
+        Dim Shown As List(Of String) = Texts(Rep), Page As DevExpress.XtraPrinting.Page = Rep.PrintingSystem.Pages(0)
         Assert.Contains("Anand Stores", Shown)
         Assert.Contains("Sales Register   between  From Date 01/01/26  To Date 31/12/26", Shown)
         Assert.Contains("Sub Total", Shown)
@@ -36,6 +44,22 @@ Public Class PrintTests
         Assert.Contains("1 / 1", Shown)
         Assert.Equal(827, Page.Width)
         Assert.Empty(Harness.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub RollPaperPreviewIsAsHighAsItsRowsAndBands()
+        OpenSettings()
+        Harness.Ui(Sub() Sheet("spPageSettings").Cells(0, 1).Text = "Custom")
+        Run("spPageSettings_Change", Nothing, New ChangeEventArgs(Nothing, 0, 1))
+        Harness.Ui(Sub() Sheet("spPageSettings").Cells(1, 1).Text = "0")
+        Dim Rep As ReportsPrintDesigner = Preview()
+        Assert.Empty(Harness.Messages)
+        Dim Bands As Integer = Rep.Bands.Cast(Of Band).Where(Function(B) Not TypeOf B Is DetailBand).Sum(Function(B) B.Height)
+        Dim Rows As Integer = Rep.Dsprint.Tables(0).Rows.Count * Rep.Bands.GetBandByType(GetType(DetailBand)).Height
+        Dim First As DevExpress.XtraPrinting.Page = Rep.PrintingSystem.Pages(0)
+        Assert.Equal(Rows + Bands + Rep.Margins.Top + Rep.Margins.Bottom, First.Height)
+        ' All twelve sample bills, by their dates, on the first page.
+        Assert.Equal(12, PageTexts(First).Count(Function(T) Date.TryParseExact(T, "dd/MM/yy", Nothing, Globalization.DateTimeStyles.None, Nothing)))
     End Sub
 
     <Fact>
@@ -60,7 +84,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub RowsAreNumberedAmountsWrittenInWordsAndRollPaperSizedToItsRows()
+    Public Sub RowsAreNumberedAndAmountsWrittenInWords()
         Dim Rep As ReportsPrintDesigner = Harness.Ui(Function() New ReportsPrintDesigner)
         Dim Data As New DataSet, Table As DataTable = Data.Tables.Add("1 Detail Section")
         Table.Columns.Add("Area") : Table.Columns.Add("Amount", GetType(Decimal))
@@ -77,12 +101,9 @@ Public Class PrintTests
             Detail.Controls.Add(Label)
         Next
         Rep.Bands.Add(Group) : Rep.Bands.Add(Detail)
-        Rep.Margins = New Drawing.Printing.Margins(10, 10, 20, 20)
-        Rep.PageSize = New Drawing.Size(827, 0)
         Rep.Dsprint = Data : Rep.DataSource = Data
         Harness.Ui(Sub() Rep.CreateDocument())
         Dim Shown As List(Of String) = Texts(Rep)
         Assert.Equal({"1", "1", "One Hundred Only", "2", "1", "Twenty and Fifty Paise Only", "3", "2", "Three Only"}, Shown)
-        Assert.Equal(3 * 25 + 30 + 20 + 20, Rep.PageSize.Height)
     End Sub
 End Class

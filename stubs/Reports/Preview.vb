@@ -62,7 +62,7 @@ Namespace DevExpress.XtraPrinting
                 Case PrintingSystemCommand.ClosePreview
                     If Preview IsNot Nothing Then Preview.Close()
                 Case PrintingSystemCommand.SubmitParameters
-                    If Preview IsNot Nothing Then Preview.Submit() Else Rep.OnParams(True, New ParametersRequestEventArgs(New ParameterInfo() {})) : Rep.CreateDocument()
+                    If Preview IsNot Nothing Then Preview.Submit() Else Rep.OnParams(True, New ParametersRequestEventArgs(New ParameterInfo() {})) : Rep.BuildDocument()
             End Select
         End Sub
         ''' Sends the laid-out pages to a printer (the default one when the name is empty).
@@ -210,7 +210,7 @@ Namespace DevExpress.XtraReports.UI
                 End If
             Next
             R.OnParams(True, New ParametersRequestEventArgs(Info.ToArray()))
-            R.CreateDocument()
+            R.BuildDocument()
             ShowPages()
         End Sub
     End Class
