@@ -144,8 +144,7 @@ Namespace DevExpress.XtraReports.UI
             Text = "Preview - " & r.Name : Width = 1150 : Height = 850 : StartPosition = FormStartPosition.CenterScreen
             Viewer.PrintingSystem = ps
             Controls.Add(Viewer)
-            Dim asked = r.RequestParameters AndAlso r.Parameters.Any(Function(p) p.Visible)
-            If asked Then
+            If r.AsksForParameters Then
                 Dim pnl As New FlowLayoutPanel With {.Dock = DockStyle.Left, .Width = 220, .FlowDirection = FlowDirection.TopDown, .WrapContents = False, .AutoScroll = True, .Padding = New Padding(6)}
                 For Each p In r.Parameters.Where(Function(x) x.Visible)
                     Dim ed As System.Windows.Forms.Control
