@@ -670,7 +670,9 @@ Public Class RepPrintUtility
             Dim DataCtl As DevExpress.XtraReports.UI.XRControl = Nothing
             For Each Item In Band.Controls
                 DataCtl = FindColumn(Item, sColName)
-                Exit For
+                If (DataCtl Is Nothing) = False Then
+                    Exit For
+                End If
             Next
             If DataCtl Is Nothing Then Return False
             Return True

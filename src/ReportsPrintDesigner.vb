@@ -12,7 +12,7 @@ Public Class ReportsPrintDesigner
     Inherits XtraReport
 
     Public Params As PrintParams
-    Public Shared SharedParams As PrintParams
+    Public SharedParams As PrintParams
     Public Dsprint As DataSet
     Public bFreeColFound, bDiscColFound As Boolean
     Public sDesignedFreeColName As String
@@ -78,8 +78,9 @@ Public Class ReportsPrintDesigner
     Private Sub RepAfterPrintEvent(ByVal Sender As Object, ByVal e As System.EventArgs)
 
         Try
-            ' Resetting here makes the next print or preview number rows from 1 again.
+            ' Resetting here makes the next print or preview number rows and groups from 1 again.
             Sno = 0
+            GrpSno = 1
             ' Reapplies the detail sort order captured at parameter submit. Nothing is done until
             ' a submit has filled DetailOrders.
             If Not DetailOrders Is Nothing Then
@@ -102,17 +103,36 @@ Public Class ReportsPrintDesigner
             If Me.PageSize.Height = 0 Then
                 Dim Height As Double
                 Dim ctl As Band
+                Dim GrpHeads As New List(Of GroupHeaderBand), GrpFoots As Integer
+                For Each ctl In Me
+                    If TypeOf ctl Is GroupHeaderBand Then GrpHeads.Add(ctl)
+                Next
                 For Each ctl In Me
                     ' The detail band is left out here because its height is counted once per row
                     ' below.
                     If Not TypeOf ctl Is DetailBand Then
-                        Height += ctl.Height
+                        ' A group band prints once per group: the k-th group header or footer
+                        ' groups by the fields of the first k group headers, so it counts the
+                        ' distinct values of those fields in the first table.
+                        Dim Times As Integer = 1
+                        Dim Level As Integer = If(TypeOf ctl Is GroupHeaderBand, GrpHeads.IndexOf(ctl), If(TypeOf ctl Is GroupFooterBand, GrpFoots, -1))
+                        If TypeOf ctl Is GroupFooterBand Then GrpFoots += 1
+                        If Level >= 0 AndAlso Level < GrpHeads.Count Then
+                            Dim GrpFields As New List(Of String)
+                            For Each GrpHead As GroupHeaderBand In GrpHeads.Take(Level + 1)
+                                For Each fld As GroupField In GrpHead.GroupFields
+                                    If Me.Dsprint.Tables(0).Columns.Contains(fld.FieldName) Then GrpFields.Add(fld.FieldName)
+                                Next
+                            Next
+                            If GrpFields.Count > 0 Then Times = Me.Dsprint.Tables(0).DefaultView.ToTable(True, GrpFields.ToArray).Rows.Count
+                        End If
+                        Height += ctl.Height * Times
                     End If
                 Next
                 ' For roll paper the page is sized to fit every row with no page break: rows of
-                ' the first table times the detail band height, plus all other bands and both
-                ' margins. For example, 12 rows × 25 + 150 of other bands + 20 + 20 of margins
-                ' gives 490.
+                ' the first table times the detail band height, plus all other bands (group bands
+                ' once per group) and both margins. For example, 12 rows × 25 + 150 of other bands
+                ' + 20 + 20 of margins gives 490.
                 Me.PageSize = New Size(Me.PageSize.Width, (Me.Dsprint.Tables(0).Rows.Count * Me.Bands.GetBandByType(GetType(DetailBand)).Height) + Height + Me.Margins.Top + Me.Margins.Bottom)
             End If
         Catch ex As Exception
@@ -144,6 +164,7 @@ Public Class ReportsPrintDesigner
 
                     End If
                 Catch ex As Exception
+                    XtraMessageBox.Show(Util.FormatErrorMessage(ex, ErrorMsgFormat.MessageAllwithHeader), msgheader, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End Try
 
             End If
@@ -174,8 +195,9 @@ Public Class ReportsPrintDesigner
                 Dim fld As GroupField
                 For Each fld In GrpHeaderBnd.GroupFields
                     ' Any differing group field starts a new group. Exit For counts a row once
-                    ' even when several fields change together.
-                    If Me.GetPreviousColumnValue(fld.FieldName).ToString <> Me.GetCurrentColumnValue(fld.FieldName).ToString Then
+                    ' even when several fields change together. The first row has no previous
+                    ' value and stays in group 1.
+                    If Not Me.GetPreviousColumnValue(fld.FieldName) Is Nothing AndAlso Me.GetPreviousColumnValue(fld.FieldName).ToString <> Me.GetCurrentColumnValue(fld.FieldName).ToString Then
                         GrpSno += 1
                         Exit For
                     End If
@@ -198,8 +220,7 @@ Public Class ReportsPrintDesigner
     End Sub
     Private Sub ReportDesigner_ParametersRequestSubmit(ByVal sender As Object, ByVal e As DevExpress.XtraReports.Parameters.ParametersRequestEventArgs) Handles MyBase.ParametersRequestSubmit
         Try
-            ' Each submit starts from the snapshot taken at designer load. Because SharedParams is
-            ' Shared, the last report instance to load sets it for all instances.
+            ' Each submit starts from this report's snapshot, taken at designer load or preview.
             Params = CType(SharedParams.Clone, PrintParams)
             Dim pinfo As ParameterInfo
             Dim myCol As New MyParameterCollection
@@ -300,6 +321,7 @@ Public Class ReportsPrintDesigner
                         AddEvent(Ctl)
                     Next
                     If Not LastDetailCtrl Is Nothing Then
+                        RemoveHandler LastDetailCtrl.AfterPrint, AddressOf AddFreeRow
                         AddHandler LastDetailCtrl.AfterPrint, AddressOf AddFreeRow
                     End If
                 Else
@@ -317,6 +339,7 @@ Public Class ReportsPrintDesigner
     Private Sub AddEvent(ByVal Ctl As XRControl)
         Try
             If Not Ctl.HasChildren Then
+                RemoveHandler Ctl.BeforePrint, AddressOf Me.AssignFreeString
                 AddHandler Ctl.BeforePrint, AddressOf Me.AssignFreeString
                 LastDetailCtrl = New XRControl
                 ' For a leaf, LastDetailCtrl becomes that leaf.
@@ -372,6 +395,7 @@ Public Class ReportsPrintDesigner
     Private Sub AddHeaderFooterEvent(ByVal Ctl As XRControl)
         Try
             If Not Ctl.HasChildren Then
+                RemoveHandler Ctl.BeforePrint, AddressOf Me.HeaderFooterDataBeforePrint
                 AddHandler Ctl.BeforePrint, AddressOf Me.HeaderFooterDataBeforePrint
                 If RollPaper Then
                     Ctl.CanGrow = False
@@ -394,10 +418,10 @@ Public Class ReportsPrintDesigner
             Dim xc As XRControl
 
             Dim Ctl As XRControl = Nothing
-            ' Only the first top-level control of the band is searched.
+            ' The band's top-level controls are searched in turn until one holds the column.
             For Each xc In CType(Band, XRControl).Controls
                 Ctl = FindColumn(xc, sColName)
-                Exit For
+                If Not Ctl Is Nothing Then Exit For
             Next
 
             If Ctl Is Nothing Then Return False

@@ -119,7 +119,7 @@ Partial Public Class ReportsPrintSettings
 
                         'Delete reportssprintsettingscustomized
                         Fennoren.Win.DShopaid.Helper.Util.Delete("reportssprintsettingscustomized", _
-                          Con, trn, "SettingNo=" & dsExists.Tables(0).Rows(0).Item("SettingNo"))
+                          Con, trn, "Reportid=" & ImportReportID & " and SettingNo=" & dsExists.Tables(0).Rows(0).Item("SettingNo"))
 
                         Fennoren.Win.DShopaid.Helper.Util.Delete("reportsPrintDesignCustomized", _
                          Con, trn, "Reportid=" & ImportReportID & " and SettingNo=" & dsExists.Tables(0).Rows(0).Item("SettingNo"))
@@ -230,7 +230,7 @@ Partial Public Class ReportsPrintSettings
                 FileSelected.SelectedPath = System.Environment.CurrentDirectory
             End If
 
-            FileSelected.ShowDialog()
+            If FileSelected.ShowDialog() <> DialogResult.OK Then Exit Sub
             BasePath = FileSelected.SelectedPath
             If BasePath <> "" Then
                 Dim Arr As Array

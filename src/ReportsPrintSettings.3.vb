@@ -145,7 +145,7 @@ Partial Public Class ReportsPrintSettings
 
     ''' <summary>
     ''' Adds one group header and footer band pair for each checked row in sprGrp. Any exception
-    ''' here is swallowed without a message.
+    ''' here is shown.
     ''' </summary>
     Private Sub SubTotalGrouping(ByVal subtotalexists As Boolean)
         Dim GroupBy As String
@@ -166,7 +166,7 @@ Partial Public Class ReportsPrintSettings
             End If
 
         Catch ex As Exception
-
+            DevExpress.XtraEditors.XtraMessageBox.Show(Util.FormatErrorMessage(ex), Me.MsgHeader, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
         End Try
     End Sub
 

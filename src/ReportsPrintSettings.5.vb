@@ -76,18 +76,18 @@ Partial Public Class ReportsPrintSettings
                                 ' reads "TableName.ColumnCaption".
                                 DTd.DataBindings.Add("Text", DsPRINT, DsPRINT.Tables(0).ToString & "." & DsPRINT.Tables(0).Columns(c).Caption)
                                 DirectCast(DTd, XRLabel).Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
-                                DirectCast(DTd, XRLabel).Summary.Running = SummaryRunning.Page
+                                DirectCast(DTd, XRLabel).Summary.Running = SummaryRunning.Report
                                 DTd.TextAlignment = TextAlignment.MiddleRight
                             ElseIf Val(DosDs.Tables(0).Rows(1).Item(DosDs.Tables(0).Columns(X).Caption)) = 3 Then
                                 DTd.DataBindings.Add("Text", DsPRINT, DsPRINT.Tables(0).ToString & "." & DsPRINT.Tables(0).Columns(c).Caption)
                                 DirectCast(DTd, XRLabel).Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
-                                DirectCast(DTd, XRLabel).Summary.Running = SummaryRunning.Page
+                                DirectCast(DTd, XRLabel).Summary.Running = SummaryRunning.Report
                                 DirectCast(DTd, XRLabel).Summary.FormatString = "{0:0.00}"
                                 DTd.TextAlignment = TextAlignment.MiddleRight
                             ElseIf Val(DosDs.Tables(0).Rows(1).Item(DosDs.Tables(0).Columns(X).Caption)) = 4 Then
                                 DTd.DataBindings.Add("Text", DsPRINT, DsPRINT.Tables(0).ToString & "." & DsPRINT.Tables(0).Columns(c).Caption)
                                 DirectCast(DTd, XRLabel).Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
-                                DirectCast(DTd, XRLabel).Summary.Running = SummaryRunning.Page
+                                DirectCast(DTd, XRLabel).Summary.Running = SummaryRunning.Report
                                 DirectCast(DTd, XRLabel).Summary.FormatString = "{0:0.000}"
                                 DTd.TextAlignment = TextAlignment.MiddleRight
                             End If

@@ -201,7 +201,7 @@ Partial Public Class ReportsPrintSettings
                 End If
 
             End If
-            If SettingName = "" Then
+            If SettingName = "" Or UCase(SettingName) = "DEFAULT" Then
                 DevExpress.XtraEditors.XtraMessageBox.Show("Invalid Setting Name", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
@@ -293,11 +293,12 @@ Partial Public Class ReportsPrintSettings
 
             ' A new DOS setting that failed validation, or whose Tlength times 10 exceeds 780
             ' (e.g. 79 gives 790), saves no layout. This branch does not commit, and the setting
-            ' cell returns to "Add New".
+            ' cell returns to "Add New", which the reload below keeps.
             If newsetting And IsDosSetting AndAlso ((isvalidsetting = False) Or (Val(Tlength * MAX_DETAIL_ROWS_DISPLAY) > 780)) Then
                 SpModule.ActiveSheet.Cells(1, 1).Value = 0
                 SpModule.ActiveSheet.Cells(1, 1).Tag = 0
                 SpModule.ActiveSheet.Cells(1, 1).Text = "Add New"
+                SettingName = "Add New" : SettingNo = 0
             Else
                 ' Set the print design
                 RptSettingDesign.SettingNo = SettingNo
@@ -331,8 +332,9 @@ Partial Public Class ReportsPrintSettings
             Con.Close()
             stpsr = Nothing
             Con = Nothing
-            ' Reloads the setting list and selects the saved setting. It then raises the close-up
-            ' handler so the dialog reloads the setting as if the user had picked it.
+            ' Reloads the setting list and selects the saved setting, or "Add New" when nothing was
+            ' saved. It then raises the close-up handler so the dialog reloads the setting as if
+            ' the user had picked it.
             LoadSettingName(False)
             SpModule.ActiveSheet.Cells(1, 1).Text = SettingName
             SpModule.ActiveSheet.Cells(1, 1).Value = SettingNo

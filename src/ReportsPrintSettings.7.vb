@@ -106,16 +106,18 @@ AddParam:
             ElseIf RepMode = REPORT_MODE.PREVIEW Then
                 Rep.ScriptLanguage = DevExpress.XtraReports.ScriptLanguage.VisualBasic
 
-                Rep.ScriptReferences = New String() {"F:\DOTNET2005\Shopaid.Net\reportssprintsettings\bin"}
+                Rep.ScriptReferences = New String() {Application.StartupPath}
                 Rep.PrintingSystem.ShowMarginsWarning = False
                 ' The preview's parameter submit rebuilds from this snapshot, as the designer's does from the one taken at its load.
-                ReportsPrintDesigner.SharedParams = Rep.Params.Clone()
+                Rep.SharedParams = Rep.Params.Clone()
                 Rep.CreateDocument()
                 Rep.ShowPreviewDialog()
             End If
             GC.Collect()
         Catch ex As Exception
             XtraMessageBox.Show(FormatErrorMessage(ex, ErrorMsgFormat.Detailed), MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Finally
+            xrdesignformex.Dispose()
         End Try
     End Sub
     Private Sub ExportSetting()
@@ -251,8 +253,9 @@ AddParam:
     End Function
     Private Sub LoadSettingName(Optional ByVal IsloadFromReport As Boolean = False)
         Dim defValue As Object = -1
+        Dim conn As IDbConnection = Nothing
         Try
-            Dim conn As IDbConnection = GetConnection()
+            conn = GetConnection()
             conn.Open()
             Dim ipParams As New MyParameterCollection
             Dim rID As Integer
@@ -303,6 +306,8 @@ AddParam:
             End If
         Catch ex As Exception
             XtraMessageBox.Show(FormatErrorMessage(ex, ErrorMsgFormat.Detailed), MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Finally
+            If Not conn Is Nothing Then conn.Close()
         End Try
     End Sub
 End Class

@@ -59,7 +59,7 @@ Partial Public Class ReportsPrintSettings
                     Dim Param As IDbDataParameter
                     Param = Util.GetParameter
                     Param.ParameterName = par.ParameterName
-                    If Param.ParameterName = "@Date" Then Param.Value = DBNull.Value
+                    If Param.ParameterName = "@Date" Then par.parameterValue = DBNull.Value
                 Next
             End If
             DsPRINT = Util.GetDataSet4SP(sProcedureName, ReportParams, Util.UserCon, Nothing)

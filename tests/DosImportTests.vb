@@ -25,6 +25,13 @@ Public Class DosImportTests
         Assert.Contains("Grand Total", Design)
         Assert.Contains("Sub Total", Design)
         Assert.Contains("1 Detail Section.Amount", Design)
+        ' On paper three inches high the report runs to several pages; the grand total is the whole report's.
+        Harness.Ui(Sub() Sheet("spPageSettings").Cells(0, 1).Text = "Custom")
+        Run("spPageSettings_Change", Nothing, New ChangeEventArgs(Nothing, 0, 1))
+        Harness.Ui(Sub() Sheet("spPageSettings").Cells(1, 1).Text = "3")
+        Dim Rep As DevExpress.XtraReports.UI.XtraReport = Preview()
+        Assert.True(Rep.PrintingSystem.Pages.Count > 1)
+        Assert.Contains("16282.49", PrintTests.PageTexts(Rep.PrintingSystem.Pages.Last()))
     End Sub
 
     <Fact>
@@ -32,6 +39,8 @@ Public Class DosImportTests
         Harness.Query("Update reportprintinfo Set columnlength = '8|10|34|10|8|12'")
         ImportFromDos("Too Wide", False)
         Assert.Contains("Width Exceeds the limit (MaxLimit:78)", Harness.Messages)
+        Assert.Equal("Add New", Harness.Ui(Function() Sheet("SpModule").Cells(1, 1).Text))
+        Assert.DoesNotContain("Unable to retreive the selected setting details", Harness.Messages)
         Harness.Query("Update reportprintinfo Set columnlength = '8|10|24|10|8'")
         Run("sprImportDos_ButtonClicked", Nothing, New EditorNotifyEventArgs(Nothing, Nothing, 2, 0))
         Assert.Contains("Selected Setting Not Valid To Convert", Harness.Messages)

@@ -17,21 +17,6 @@ Public Class PrintTests
         Return DirectCast(Harness.Member(P, "Items"), IEnumerable).Cast(Of Object).Select(Function(Item) CStr(Harness.Member(Item, "Text")))
     End Function
 
-    ''' <summary>Previews from the settings window, submitting dates that cover the sample's bills.</summary>
-    Private Function Preview() As XtraReport
-        Dim Rep As XtraReport = Nothing
-        Harness.WhenModal(Sub(F)
-                              Rep = DirectCast(Harness.Member(Settings, "Rep"), XtraReport)
-                              Assert.Empty(Rep.PrintingSystem.Pages)
-                              Dim Dates As List(Of DateTimePicker) = Controls(Of DateTimePicker)(F)
-                              Dates(0).Value = #1/1/2026# : Dates(1).Value = #12/31/2026#
-                              Controls(Of Button)(F).First(Function(X) X.Text = "Submit").PerformClick()
-                              F.Close()
-                          End Sub)
-        ClickToolbar("tButPreview")
-        Return Rep
-    End Function
-
     <Fact>
     Public Sub PreviewShowsTheReportOnItsPaperWithItsData()
         OpenSettings()
@@ -54,12 +39,15 @@ Public Class PrintTests
         Harness.Ui(Sub() Sheet("spPageSettings").Cells(1, 1).Text = "0")
         Dim Rep As ReportsPrintDesigner = Preview()
         Assert.Empty(Harness.Messages)
-        Dim Bands As Integer = Rep.Bands.Cast(Of Band).Where(Function(B) Not TypeOf B Is DetailBand).Sum(Function(B) B.Height)
+        ' The group footer prints once for each of the sample's three areas.
+        Dim Bands As Integer = Rep.Bands.Cast(Of Band).Where(Function(B) Not TypeOf B Is DetailBand).Sum(Function(B) B.Height * If(TypeOf B Is GroupFooterBand, 3, 1))
         Dim Rows As Integer = Rep.Dsprint.Tables(0).Rows.Count * Rep.Bands.GetBandByType(GetType(DetailBand)).Height
-        Dim First As DevExpress.XtraPrinting.Page = Rep.PrintingSystem.Pages(0)
+        Dim First As DevExpress.XtraPrinting.Page = Rep.PrintingSystem.Pages.Single()
         Assert.Equal(Rows + Bands + Rep.Margins.Top + Rep.Margins.Bottom, First.Height)
-        ' All twelve sample bills, by their dates, on the first page.
+        ' All twelve sample bills, by their dates, every sub total and the grand total on the one page.
         Assert.Equal(12, PageTexts(First).Count(Function(T) Date.TryParseExact(T, "dd/MM/yy", Nothing, Globalization.DateTimeStyles.None, Nothing)))
+        Assert.Equal(3, PageTexts(First).Count(Function(T) T = "Sub Total"))
+        Assert.Contains("16282.49", PageTexts(First))
     End Sub
 
     <Fact>
@@ -74,6 +62,8 @@ Public Class PrintTests
                                                     Shown = Texts(DirectCast(Designer, XRDesignFormEx).DesignPanel.Report)
                                                     Preview.Close()
                                                 End Sub)
+                              ' Another report loaded in a designer meanwhile keeps its own parameters.
+                              Call New XRDesignPanel().OpenReport(New ReportsPrintDesigner With {.Params = New PrintParams With {.StoredProcedureName = "dsp_Other"}})
                               DirectCast(Designer, XRDesignFormEx).DesignPanel.ExecCommand(ReportCommand.ShowPreviewTab)
                               Designer.Close()
                           End Sub)
@@ -102,8 +92,10 @@ Public Class PrintTests
         Next
         Rep.Bands.Add(Group) : Rep.Bands.Add(Detail)
         Rep.Dsprint = Data : Rep.DataSource = Data
-        Harness.Ui(Sub() Rep.CreateDocument())
-        Dim Shown As List(Of String) = Texts(Rep)
-        Assert.Equal({"1", "1", "One Hundred Only", "2", "1", "Twenty and Fifty Paise Only", "3", "2", "Three Only"}, Shown)
+        For Each Pass As Integer In {1, 2}
+            Harness.Ui(Sub() Rep.CreateDocument())
+            Assert.Equal({"1", "1", "One Hundred Only", "2", "1", "Twenty and Fifty Paise Only", "3", "2", "Three Only"}, Texts(Rep))
+        Next
+        Assert.Empty(Harness.Messages)
     End Sub
 End Class

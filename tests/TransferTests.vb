@@ -53,10 +53,13 @@ Public Class TransferTests
         Import("Imported")
         Assert.Contains("Setting Name 'Imported' Already Found" & vbNewLine & "Do You Want To Overwrite?", Harness.Messages)
         Assert.Equal(1, Count("SettingName = 'Imported' And SettingNo = 2"))
+        ' Another report's setting of the same number stays when this one is overwritten.
+        Harness.Query("Insert Into reportssprintsettingscustomized (Reportid, Selectmode, SettingNo, SettingName) Values (102, 'S', 2, 'Other Report')")
         Import("Imported")
         Assert.Equal("Settings Name : Imported Imported Successfully!!", Harness.Messages.Last())
         Assert.Equal(1, Count("SettingName = 'Imported' And SettingNo = 2"))
-        Assert.Equal(2, Count("1=1"))
+        Assert.Equal(1, Count("Reportid = 102"))
+        Assert.Equal(3, Count("1=1"))
     End Sub
 
     <Fact>

@@ -45,6 +45,21 @@ Public MustInherit Class WindowFixture
         Run("ToolBar1_ButtonClick", Nothing, New ToolBarButtonClickEventArgs(B))
     End Sub
 
+    ''' <summary>Previews from the settings window, submitting dates that cover the sample's bills.</summary>
+    Protected Function Preview() As DevExpress.XtraReports.UI.XtraReport
+        Dim Rep As DevExpress.XtraReports.UI.XtraReport = Nothing
+        Harness.WhenModal(Sub(F)
+                              Rep = DirectCast(Harness.Member(Settings, "Rep"), DevExpress.XtraReports.UI.XtraReport)
+                              Assert.Empty(Rep.PrintingSystem.Pages)
+                              Dim Dates As List(Of DateTimePicker) = Controls(Of DateTimePicker)(F)
+                              Dates(0).Value = #1/1/2026# : Dates(1).Value = #12/31/2026#
+                              Controls(Of Button)(F).First(Function(X) X.Text = "Submit").PerformClick()
+                              F.Close()
+                          End Sub)
+        ClickToolbar("tButPreview")
+        Return Rep
+    End Function
+
     ' Chooses or types a setting name in the list, as the combo's close-up hands it on.
     Protected Sub ChooseSetting(ByVal Name As String)
         Harness.Ui(Sub() Sheet("SpModule").Cells(1, 1).Text = Name)
@@ -83,6 +98,26 @@ Public Class WindowTests
                        Assert.True(DirectCast(Harness.Member(Settings, "chkDefault"), DevExpress.XtraEditors.CheckEdit).Checked)
                    End Sub)
         Assert.Empty(Harness.Messages)
+        ' Loading the list again gives its connection back each time.
+        Dim Sessions As Func(Of Integer) = Function() CInt(Harness.Query("Show Status Like 'Threads_connected'").Rows(0)(1))
+        Dim Before As Integer = Sessions()
+        For Load As Integer = 1 To 5
+            Run("LoadSettingName", False)
+        Next
+        Assert.True(Sessions() - Before <= 1)
+    End Sub
+
+    <Fact>
+    Public Sub Report198FetchesItsDataWithoutTheDate()
+        Harness.Query("Create Or Replace Procedure dsp_AsOf(`Date` DATETIME) Select IfNull(`Date`, 'none') As AsOf")
+        Harness.Query("Insert Into reportaction Select 198, Selectmode, 'dsp_AsOf', PrintId, SummaryRowsVisible, PrintCountTable From reportaction Where Reportid = 101")
+        OpenSettings()
+        Harness.Ui(Sub() Sheet("SpModule").Cells(0, 1).Tag = 198)
+        Dim Params As New MyParameterCollection From {New MyParameter("@Date", "2026-03-10")}
+        Harness.Ui(Sub() Settings.ReportParams = Params)
+        Run("LoadDetailSection")
+        Assert.Empty(Harness.Messages)
+        Assert.Equal("none", DirectCast(Harness.Member(Settings, "DsPRINT"), DataSet).Tables(0).Rows(0)("AsOf").ToString)
     End Sub
 
     <Fact>

@@ -123,10 +123,10 @@ INSERT INTO reportsprintdesigncustomized (Reportid, Selectmode, SettingNo, Desig
         <XRTableCell Height="20" Borders="Top" CanGrow="False" Font="DejaVu Sans;8.25;1;3" />
         <XRTableCell Width="240" Height="20" Borders="Top" CanGrow="False" Font="DejaVu Sans;8.25;1;3" />
         <XRTableCell Height="20" Borders="Top" CanGrow="False" Font="DejaVu Sans;8.25;1;3" />
-        <XRTableCell Width="80" Height="20" TextAlignment="MiddleRight" Borders="Top" CanGrow="False" Font="DejaVu Sans;8.25;1;3" SummaryFunc="Sum" SummaryRunning="Page" SummaryFormat="">
+        <XRTableCell Width="80" Height="20" TextAlignment="MiddleRight" Borders="Top" CanGrow="False" Font="DejaVu Sans;8.25;1;3" SummaryFunc="Sum" SummaryRunning="Report" SummaryFormat="">
           <Binding Property="Text" Member="1 Detail Section.Qty" Format="" />
         </XRTableCell>
-        <XRTableCell Width="120" Height="20" TextAlignment="MiddleRight" Borders="Top" CanGrow="False" Font="DejaVu Sans;8.25;1;3" SummaryFunc="Sum" SummaryRunning="Page" SummaryFormat="{0:0.00}">
+        <XRTableCell Width="120" Height="20" TextAlignment="MiddleRight" Borders="Top" CanGrow="False" Font="DejaVu Sans;8.25;1;3" SummaryFunc="Sum" SummaryRunning="Report" SummaryFormat="{0:0.00}">
           <Binding Property="Text" Member="1 Detail Section.Amount" Format="" />
         </XRTableCell>
       </XRTableRow>
