@@ -169,7 +169,6 @@ Public Class RepPrintUtility
             ' DsPrint is passed ByRef and filled there; it holds nothing before this call.
             SetAllInfoToReport(Rep, DsPrint, TCon, RptPrintMaster)
 
-            Dim sAfterPrintExec As String = ""
             nOrgCopy = 0
             Try
                 ' nOrgCopy is 2 when the first row has a positive PrintCount and 1 when it is
@@ -215,16 +214,16 @@ Public Class RepPrintUtility
 
                         For Each key In RInfo4Cust.Keys
                             If Util.GetOptionParameter(9, "Live Statistics Updation In FacPack", False, False, Nothing, Nothing, Nothing) Then
-                                Dim dbstocknosearchmaster As New MyParameterCollection
+                                Dim ChallanParams As New MyParameterCollection
                                 ' The criteria text is wrapped in quotes with its own quotes
                                 ' doubled, so the procedure receives it as a quoted literal
                                 ' rather than a bare condition.
-                                dbstocknosearchmaster.Add(New MyParameter("@Criteria", "'" & Replace(ThisPrintCntCriteria, "'", "''") & "'"))
-                                dbstocknosearchmaster.Add(New MyParameter("@PrintDate", Chqdate))
-                                dbstocknosearchmaster.Add(New MyParameter("@Source", 1))
-                                dbstocknosearchmaster.Add(New MyParameter("@VoucherNo", key))
-                                dbstocknosearchmaster.Add(New MyParameter("@VoucherDate", RInfo4Cust(key)))
-                                Util.ExecuteSP("dsp_FaBankChallanPrintAll", dbstocknosearchmaster, TCon, trans)
+                                ChallanParams.Add(New MyParameter("@Criteria", "'" & Replace(ThisPrintCntCriteria, "'", "''") & "'"))
+                                ChallanParams.Add(New MyParameter("@PrintDate", Chqdate))
+                                ChallanParams.Add(New MyParameter("@Source", 1))
+                                ChallanParams.Add(New MyParameter("@VoucherNo", key))
+                                ChallanParams.Add(New MyParameter("@VoucherDate", RInfo4Cust(key)))
+                                Util.ExecuteSP("dsp_FaBankChallanPrintAll", ChallanParams, TCon, trans)
                             End If
                             ' The procedure's criteria matches only cheques with no presented
                             ' date, so it is called before this update sets that date. The
@@ -235,13 +234,13 @@ Public Class RepPrintUtility
 
                         For Each key In RInfo4FA.Keys
                             If Util.GetOptionParameter(9, "Live Statistics Updation In FacPack", False, False, Nothing, Nothing, Nothing) Then
-                                Dim dbstocknosearchmaster As New MyParameterCollection
-                                dbstocknosearchmaster.Add(New MyParameter("@Criteria", "'" & Replace(ThisPrintCntCriteria, "'", "''") & "'"))
-                                dbstocknosearchmaster.Add(New MyParameter("@PrintDate", Chqdate))
-                                dbstocknosearchmaster.Add(New MyParameter("@Source", 2))
-                                dbstocknosearchmaster.Add(New MyParameter("@VoucherNo", key))
-                                dbstocknosearchmaster.Add(New MyParameter("@VoucherDate", RInfo4FA(key)))
-                                Util.ExecuteSP("dsp_FaBankChallanPrintAll", dbstocknosearchmaster, TCon, trans)
+                                Dim ChallanParams As New MyParameterCollection
+                                ChallanParams.Add(New MyParameter("@Criteria", "'" & Replace(ThisPrintCntCriteria, "'", "''") & "'"))
+                                ChallanParams.Add(New MyParameter("@PrintDate", Chqdate))
+                                ChallanParams.Add(New MyParameter("@Source", 2))
+                                ChallanParams.Add(New MyParameter("@VoucherNo", key))
+                                ChallanParams.Add(New MyParameter("@VoucherDate", RInfo4FA(key)))
+                                Util.ExecuteSP("dsp_FaBankChallanPrintAll", ChallanParams, TCon, trans)
                             End If
                             ' FA cheques are matched on VoucherNumber without quotes, so
                             ' FA-linked receipt numbers must be numeric text. Customer cheques
@@ -361,7 +360,7 @@ Public Class RepPrintUtility
                 For i = DsPrint.Tables(0).Rows.Count - 1 To 0 Step -1
                     Dim j As Integer
                     For j = 0 To SelectedBillArray.Length - 1
-                        If DsPrint.Tables(0).Rows(i).Item("bnumber").ToString <> SelectedBillArray(j).ToString Then
+                        If DsPrint.Tables(0).Rows(i).Item("bnumber").ToString <> SelectedBillArray(j) Then
                             Flag = 0
                         Else
 
@@ -386,7 +385,6 @@ Public Class RepPrintUtility
                 If Reportid = 32 Then
                     ' Report 32 prints a copy of the shared Dswin, which the caller must fill
                     ' beforehand. The procedure result read above is replaced.
-                    DsPrint = New DataSet
                     DsPrint = Dswin.Copy
                     RInfo4Cust = New Hashtable
                     RInfo4FA = New Hashtable
@@ -414,26 +412,26 @@ Public Class RepPrintUtility
 
                         For Each key In RInfo4Cust.Keys
                             If Util.GetOptionParameter(9, "Live Statistics Updation In FacPack", False, False, Nothing, Nothing, Nothing) Then
-                                Dim dbstocknosearchmaster As New MyParameterCollection
-                                dbstocknosearchmaster.Add(New MyParameter("@Criteria", "'" & Replace(ThisPrintCntCriteria, "'", "''") & "'"))
-                                dbstocknosearchmaster.Add(New MyParameter("@PrintDate", Chqdate))
-                                dbstocknosearchmaster.Add(New MyParameter("@Source", 1))
-                                dbstocknosearchmaster.Add(New MyParameter("@VoucherNo", key))
-                                dbstocknosearchmaster.Add(New MyParameter("@VoucherDate", RInfo4Cust(key)))
-                                Util.ExecuteSP("dsp_FaBankChallanPrintAll", dbstocknosearchmaster, TCon, trans)
+                                Dim ChallanParams As New MyParameterCollection
+                                ChallanParams.Add(New MyParameter("@Criteria", "'" & Replace(ThisPrintCntCriteria, "'", "''") & "'"))
+                                ChallanParams.Add(New MyParameter("@PrintDate", Chqdate))
+                                ChallanParams.Add(New MyParameter("@Source", 1))
+                                ChallanParams.Add(New MyParameter("@VoucherNo", key))
+                                ChallanParams.Add(New MyParameter("@VoucherDate", RInfo4Cust(key)))
+                                Util.ExecuteSP("dsp_FaBankChallanPrintAll", ChallanParams, TCon, trans)
                             End If
                             Util.Update("CCheques", "ChequePresentedDate='" & Util.FormatDateParameter(Chqdate) & "'", TCon, Nothing, " Receiptdate='" & Util.FormatDateParameter(RInfo4Cust(key)) & "' and TransNo='" & Replace(key, "'", "''") & "'", Nothing)
                         Next
 
                         For Each key In RInfo4FA.Keys
                             If Util.GetOptionParameter(9, "Live Statistics Updation In FacPack", False, False, Nothing, Nothing, Nothing) Then
-                                Dim dbstocknosearchmaster As New MyParameterCollection
-                                dbstocknosearchmaster.Add(New MyParameter("@Criteria", "'" & Replace(ThisPrintCntCriteria, "'", "''") & "'"))
-                                dbstocknosearchmaster.Add(New MyParameter("@PrintDate", Chqdate))
-                                dbstocknosearchmaster.Add(New MyParameter("@Source", 2))
-                                dbstocknosearchmaster.Add(New MyParameter("@VoucherNo", key))
-                                dbstocknosearchmaster.Add(New MyParameter("@VoucherDate", RInfo4FA(key)))
-                                Util.ExecuteSP("dsp_FaBankChallanPrintAll", dbstocknosearchmaster, TCon, trans)
+                                Dim ChallanParams As New MyParameterCollection
+                                ChallanParams.Add(New MyParameter("@Criteria", "'" & Replace(ThisPrintCntCriteria, "'", "''") & "'"))
+                                ChallanParams.Add(New MyParameter("@PrintDate", Chqdate))
+                                ChallanParams.Add(New MyParameter("@Source", 2))
+                                ChallanParams.Add(New MyParameter("@VoucherNo", key))
+                                ChallanParams.Add(New MyParameter("@VoucherDate", RInfo4FA(key)))
+                                Util.ExecuteSP("dsp_FaBankChallanPrintAll", ChallanParams, TCon, trans)
                             End If
                             Util.Update("FAChequeDetail", "ChequePresentedDate='" & Util.FormatDateParameter(Chqdate) & "'", TCon, Nothing, " VoucherId=3 and VoucherDate='" & Util.FormatDateParameter(RInfo4FA(key)) & "' and VoucherNumber=" & key, Nothing)
                         Next
@@ -489,7 +487,7 @@ Public Class RepPrintUtility
             For Each Band In Rep
                 If TypeOf Band Is DetailReportBand Then
                     Dim Bb As DetailReportBand = Band
-                    DirectCast(Bb, DetailReportBand).DataSource = DsPrint.Tables(DirectCast(Bb, DetailReportBand).DataMember)
+                    Bb.DataSource = DsPrint.Tables(Bb.DataMember)
                     Rep.DataSource = Nothing
                 End If
             Next
@@ -619,7 +617,7 @@ Public Class RepPrintUtility
                 If Ctl.DataBindings.Count > 0 Then
                     ' Brackets are stripped from the binding member so the message reads, for
                     ' example, "OrganizationName : Out Of Bounds".
-                    ColName = CStr(Ctl.DataBindings(0).DataMember).TrimEnd("]").TrimStart("[") & " : "
+                    ColName = Ctl.DataBindings(0).DataMember.TrimEnd("]").TrimStart("[") & " : "
                 End If
             End If
 
@@ -696,7 +694,7 @@ Public Class RepPrintUtility
                     End If
                 Next
             ElseIf Ctl.DataBindings.Count > 0 Then
-                If UCase(CStr(Ctl.DataBindings.Item(0).ToString).TrimEnd("]").TrimStart("[")) = UCase(sColName) Then
+                If UCase(Ctl.DataBindings.Item(0).ToString.TrimEnd("]").TrimStart("[")) = UCase(sColName) Then
                     Return Ctl
                 End If
             End If
@@ -929,8 +927,7 @@ Public Class RepPrintUtility
     Friend Sub CreateXmlWithDefaultNodes(ByRef XmlDoc As MSXML2.IXMLDOMDocument)
         Try
             XmlDoc = New MSXML2.DOMDocument
-            Dim sx As String = "<PrintCustomize>  </PrintCustomize>"
-            XmlDoc.loadXML(sx)
+            XmlDoc.loadXML("<PrintCustomize>  </PrintCustomize>")
             Dim setting As MSXML2.IXMLDOMElement
             setting = XmlDoc.createElement("Settings")
             setting.setAttribute("", "Wonder")
@@ -984,21 +981,21 @@ Public Class RepPrintUtility
             ' One slot per header and footer message. With three of each, the upper bound is 2
             ' + 2 + 1 = 5, with headers at 0–2 and footers at 3–5 (headers' UBound + i + 1).
             ' The columns are HeaderMessage1–3 and FooterMessage1–3.
-            Dim sColNames(UBound(HeaderMessages) + UBound(FooterMessages) + 1) As String
+            Dim MessageValues(UBound(HeaderMessages) + UBound(FooterMessages) + 1) As String
             For i = LBound(HeaderMessages) To UBound(HeaderMessages)
                 dcol = New DataColumn("HeaderMessage" & i + 1, Type.GetType("System.String"))
                 DT.Columns.Add(dcol)
-                sColNames(i) = HeaderMessages(i)
+                MessageValues(i) = HeaderMessages(i)
             Next
 
             For i = LBound(FooterMessages) To UBound(FooterMessages)
                 dcol = New DataColumn("FooterMessage" & i + 1, Type.GetType("System.String"))
                 DT.Columns.Add(dcol)
-                sColNames(UBound(HeaderMessages) + i + 1) = FooterMessages(i)
+                MessageValues(UBound(HeaderMessages) + i + 1) = FooterMessages(i)
             Next
 
             Dim dr As DataRow = DT.NewRow
-            dr.ItemArray = sColNames
+            dr.ItemArray = MessageValues
             DT.Rows.Add(dr)
 
             'Add Message  Info TO Ds
@@ -1183,9 +1180,9 @@ Public Class RepPrintUtility
     Friend Sub AddPrevMonthCaptions(ByRef Ds As DataSet)
         Try
 
-            Dim PrevQty As New Hashtable
-            PrevQty.Add(1, "I") : PrevQty.Add(2, "II") : PrevQty.Add(3, "III") : PrevQty.Add(4, "IV") : PrevQty.Add(5, "V")
-            PrevQty.Add(6, "VI") : PrevQty.Add(7, "VII") : PrevQty.Add(8, "VIII") : PrevQty.Add(9, "IX") : PrevQty.Add(10, "X")
+            Dim RomanNumerals As New Hashtable
+            RomanNumerals.Add(1, "I") : RomanNumerals.Add(2, "II") : RomanNumerals.Add(3, "III") : RomanNumerals.Add(4, "IV") : RomanNumerals.Add(5, "V")
+            RomanNumerals.Add(6, "VI") : RomanNumerals.Add(7, "VII") : RomanNumerals.Add(8, "VIII") : RomanNumerals.Add(9, "IX") : RomanNumerals.Add(10, "X")
 
             Dim sSSRptMonthFormat As String = Util.GetOptionParameter(4, "SSRptMonthFormat", True, False, Nothing, Nothing, Nothing)
             Dim DT As New DataTable
@@ -1194,15 +1191,15 @@ Public Class RepPrintUtility
             Dim i As Integer
             'PrevColumns
             For i = 1 To 3
-                DC = New DataColumn(PrevQty.Item(i) & "LastSalesQtyCap", Type.GetType("System.String"))
+                DC = New DataColumn(RomanNumerals.Item(i) & "LastSalesQtyCap", Type.GetType("System.String"))
                 DT.Columns.Add(DC)
-                DC = New DataColumn(PrevQty.Item(i) & "LastSaleValueCap", Type.GetType("System.String"))
+                DC = New DataColumn(RomanNumerals.Item(i) & "LastSaleValueCap", Type.GetType("System.String"))
                 DT.Columns.Add(DC)
-                DC = New DataColumn(PrevQty.Item(i) & "LastNetValueCap", Type.GetType("System.String"))
+                DC = New DataColumn(RomanNumerals.Item(i) & "LastNetValueCap", Type.GetType("System.String"))
                 DT.Columns.Add(DC)
-                DC = New DataColumn(PrevQty.Item(i) & "LastTaxValueCap", Type.GetType("System.String"))
+                DC = New DataColumn(RomanNumerals.Item(i) & "LastTaxValueCap", Type.GetType("System.String"))
                 DT.Columns.Add(DC)
-                DC = New DataColumn(PrevQty.Item(i) & "LastPurchasevalueCap", Type.GetType("System.String"))
+                DC = New DataColumn(RomanNumerals.Item(i) & "LastPurchasevalueCap", Type.GetType("System.String"))
                 DT.Columns.Add(DC)
             Next
 

@@ -86,9 +86,9 @@ Public Class ReportsPrintDesigner
             If Not DetailOrders Is Nothing Then
                 Dim DBand As DetailBand = Me.Bands.GetBandByType(GetType(DetailBand))
                 DBand.SortFields.Clear()
-                Dim iFld As GroupField
-                For Each iFld In DetailOrders
-                    DBand.SortFields.Add(iFld)
+                Dim Fld As GroupField
+                For Each Fld In DetailOrders
+                    DBand.SortFields.Add(Fld)
                 Next
             End If
         Catch ex As Exception
@@ -101,22 +101,22 @@ Public Class ReportsPrintDesigner
             ' A zero page height marks roll paper. Once this handler sets a height, later passes
             ' skip the resize.
             If Me.PageSize.Height = 0 Then
-                Dim Height As Double
-                Dim ctl As Band
+                Dim OtherBandsHeight As Double
+                Dim Bnd As Band
                 Dim GrpHeads As New List(Of GroupHeaderBand), GrpFoots As Integer
-                For Each ctl In Me
-                    If TypeOf ctl Is GroupHeaderBand Then GrpHeads.Add(ctl)
+                For Each Bnd In Me
+                    If TypeOf Bnd Is GroupHeaderBand Then GrpHeads.Add(Bnd)
                 Next
-                For Each ctl In Me
+                For Each Bnd In Me
                     ' The detail band is left out here because its height is counted once per row
                     ' below.
-                    If Not TypeOf ctl Is DetailBand Then
+                    If Not TypeOf Bnd Is DetailBand Then
                         ' A group band prints once per group: the k-th group header or footer
                         ' groups by the fields of the first k group headers, so it counts the
                         ' distinct values of those fields in the first table.
                         Dim Times As Integer = 1
-                        Dim Level As Integer = If(TypeOf ctl Is GroupHeaderBand, GrpHeads.IndexOf(ctl), If(TypeOf ctl Is GroupFooterBand, GrpFoots, -1))
-                        If TypeOf ctl Is GroupFooterBand Then GrpFoots += 1
+                        Dim Level As Integer = If(TypeOf Bnd Is GroupHeaderBand, GrpHeads.IndexOf(Bnd), If(TypeOf Bnd Is GroupFooterBand, GrpFoots, -1))
+                        If TypeOf Bnd Is GroupFooterBand Then GrpFoots += 1
                         If Level >= 0 AndAlso Level < GrpHeads.Count Then
                             Dim GrpFields As New List(Of String)
                             For Each GrpHead As GroupHeaderBand In GrpHeads.Take(Level + 1)
@@ -126,14 +126,14 @@ Public Class ReportsPrintDesigner
                             Next
                             If GrpFields.Count > 0 Then Times = Me.Dsprint.Tables(0).DefaultView.ToTable(True, GrpFields.ToArray).Rows.Count
                         End If
-                        Height += ctl.Height * Times
+                        OtherBandsHeight += Bnd.Height * Times
                     End If
                 Next
                 ' For roll paper the page is sized to fit every row with no page break: rows of
                 ' the first table times the detail band height, plus all other bands (group bands
                 ' once per group) and both margins. For example, 12 rows × 25 + 150 of other bands
                 ' + 20 + 20 of margins gives 490.
-                Me.PageSize = New Size(Me.PageSize.Width, (Me.Dsprint.Tables(0).Rows.Count * Me.Bands.GetBandByType(GetType(DetailBand)).Height) + Height + Me.Margins.Top + Me.Margins.Bottom)
+                Me.PageSize = New Size(Me.PageSize.Width, (Me.Dsprint.Tables(0).Rows.Count * Me.Bands.GetBandByType(GetType(DetailBand)).Height) + OtherBandsHeight + Me.Margins.Top + Me.Margins.Bottom)
             End If
         Catch ex As Exception
             XtraMessageBox.Show(Util.FormatErrorMessage(ex, ErrorMsgFormat.MessageAllwithHeader), msgheader, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -151,7 +151,6 @@ Public Class ReportsPrintDesigner
                 Dim columnname As String = arColumn(1)
                 Try
                     If Dsprint.Tables.Count > 0 AndAlso Dsprint.Tables.Contains(tablename) AndAlso Dsprint.Tables(tablename).Rows.Count > 0 Then
-                        Dim ostrColName As String = UCase(columnname)
 
                         ' Header and footer controls read only the first row of their table.
                         If Dsprint.Tables.Count > 0 AndAlso Dsprint.Tables(tablename).Columns.Contains(columnname) AndAlso Not IsDBNull(Dsprint.Tables(tablename).Rows(0)(columnname)) Then
@@ -223,7 +222,6 @@ Public Class ReportsPrintDesigner
             ' Each submit starts from this report's snapshot, taken at designer load or preview.
             Params = CType(SharedParams.Clone, PrintParams)
             Dim pinfo As ParameterInfo
-            Dim myCol As New MyParameterCollection
 
             ' Detail is looked up again here as the DetailBand whose sort fields are captured
             ' below.
@@ -341,7 +339,6 @@ Public Class ReportsPrintDesigner
             If Not Ctl.HasChildren Then
                 RemoveHandler Ctl.BeforePrint, AddressOf Me.AssignFreeString
                 AddHandler Ctl.BeforePrint, AddressOf Me.AssignFreeString
-                LastDetailCtrl = New XRControl
                 ' For a leaf, LastDetailCtrl becomes that leaf.
                 LastDetailCtrl = Ctl
                 If RollPaper Then
@@ -357,7 +354,6 @@ Public Class ReportsPrintDesigner
                         c.CanGrow = False
                     End If
                 Next
-                LastDetailCtrl = New XRControl
                 ' For a container, LastDetailCtrl becomes the container itself, replacing any
                 ' child set during the recursion. It ends as the last top-level control visited.
                 LastDetailCtrl = Ctl
@@ -370,21 +366,21 @@ Public Class ReportsPrintDesigner
         Try
             Dim Ctl As XRControl = Sender
 
-            Dim objName As String
+            Dim ColName As String
             If Ctl.DataBindings.Count > 0 Then
                 ' The binding text is stripped of brackets and uppercased. SNO and GRPSNO are
                 ' replaced by the running counters, not read from data.
-                objName = UCase(Ctl.DataBindings(0).ToString.TrimStart("[").TrimEnd("]"))
-                If objName = "SNO" Then
+                ColName = UCase(Ctl.DataBindings(0).ToString.TrimStart("[").TrimEnd("]"))
+                If ColName = "SNO" Then
                     Ctl.Text = CStr(Sno)
                 End If
-                If objName = "GRPSNO" Then
+                If ColName = "GRPSNO" Then
                     Ctl.Text = CStr(GrpSno)
                 End If
                 If Ctl.DataBindings(0).FormatString.ToUpper = "{0:WORD}" Then
                     ' A null amount leaves the control's bound text unchanged.
-                    If Not IsDBNull(GetCurrentRow.Row(objName)) Then
-                        Ctl.Text = Util.AmountInWords(GetCurrentRow.Row(objName))
+                    If Not IsDBNull(GetCurrentRow.Row(ColName)) Then
+                        Ctl.Text = Util.AmountInWords(GetCurrentRow.Row(ColName))
                     End If
                 End If
             End If
