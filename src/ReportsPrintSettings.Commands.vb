@@ -13,27 +13,27 @@ Partial Public Class ReportsPrintSettings
         Try
             ' The Tag of the report cell holds the report id. A value of 0 or less means no report
             ' is chosen.
-            If SpModule.ActiveSheet.Cells(0, 1).Tag <= 0 Then
+            If SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag <= 0 Then
                 XtraMessageBox.Show("Select the Report to perform", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                SpModule.ActiveSheet.SetActiveCell(0, 1)
+                SpModule.ActiveSheet.SetActiveCell(ROW_MODULE, COL_MODULE)
                 SpModule.Focus()
                 Exit Sub
             End If
             SaveSettingsToReport(False, False)
             SectionParams = New MyParameterCollection
             Rep.Params = New PrintParams
-            Rep.Params.SettingNo = Val(SpModule.ActiveSheet.Cells(1, 1).Value)
+            Rep.Params.SettingNo = Val(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value)
             ' A setting number of 0 means "Add New" or nothing picked, so fall back to the number
             ' kept in the cell Tag, which LoadSettingName sets to the default setting.
             If Rep.Params.SettingNo = 0 Then
-                If Not Val(SpModule.ActiveSheet.Cells(1, 1).Tag) = 0 Then
-                    Rep.Params.SettingNo = Val(SpModule.ActiveSheet.Cells(1, 1).Tag)
+                If Not Val(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Tag) = 0 Then
+                    Rep.Params.SettingNo = Val(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Tag)
                 End If
             End If
 
 
-            Rep.Params.SettingName = SpModule.ActiveSheet.Cells(1, 1).Text
-            Rep.Params.reportid = Val(SpModule.ActiveSheet.Cells(0, 1).Tag)
+            Rep.Params.SettingName = SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text
+            Rep.Params.reportid = Val(SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag)
             Rep.Params.StoredProcedureName = sProcedureName
             Rep.Params.selectmode = selectmode
             Rep.Params.ResultNames = sResultNames
@@ -79,7 +79,7 @@ AddParam:
             Rep.RequestParameters = True
             ' The report name takes the form "<report>-<setting>", using the display texts of both
             ' cells.
-            Rep.Name = SpModule.ActiveSheet.Cells(0, 1).Text & "-" & SpModule.ActiveSheet.Cells(1, 1).Text
+            Rep.Name = SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Text & "-" & SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text
             If RepMode = REPORT_MODE.DESIGN Then
                 Try
                     ' Errors are ignored here, including a Dsprint that is already Nothing.
@@ -122,25 +122,25 @@ AddParam:
     End Sub
     Private Sub ExportSetting()
         Try
-            If Val(SpModule.ActiveSheet.Cells(0, 1).Tag) <= 0 Then
+            If Val(SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag) <= 0 Then
                 XtraMessageBox.Show(Me, "Select Valid Module", "Report Print Settings", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                SpModule.ActiveSheet.SetActiveCell(0, 1)
+                SpModule.ActiveSheet.SetActiveCell(ROW_MODULE, COL_MODULE)
                 SpModule.Focus()
                 Exit Sub
             End If
             ' Exporting needs a saved setting. "Add New" has setting number 0 and is rejected.
-            If Val(SpModule.ActiveSheet.Cells(1, 1).Value) <= 0 Then
+            If Val(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value) <= 0 Then
                 XtraMessageBox.Show(Me, "Select valid Setting", "Report Print Settings", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                SpModule.ActiveSheet.SetActiveCell(1, 1)
+                SpModule.ActiveSheet.SetActiveCell(ROW_SETTING, COL_SETTING)
                 SpModule.Focus()
                 Exit Sub
             End If
             Dim tmpReportid As Integer
             Dim tmpsettingNo As Integer
-            tmpReportid = Val(SpModule.ActiveSheet.Cells(0, 1).Tag)
-            tmpsettingNo = Val(SpModule.ActiveSheet.Cells(1, 1).Value)
+            tmpReportid = Val(SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag)
+            tmpsettingNo = Val(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value)
             Dim tmpSettingName As String
-            tmpSettingName = SpModule.ActiveSheet.Cells(1, 1).Text
+            tmpSettingName = SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text
             Dim cmd As IDbCommand = GetCommand()
             Dim DS As New DataSet
             ' Single quotes in selectmode are doubled so the value stays inside its SQL string
@@ -187,9 +187,9 @@ AddParam:
         Dim SettingName As String
         Dim t As IDbTransaction
         Try
-            ModuleId = Val(SpModule.ActiveSheet.Cells(0, 1).Tag)
-            settingNo = Val(SpModule.ActiveSheet.Cells(1, 1).Value)
-            SettingName = Trim(SpModule.ActiveSheet.Cells(1, 1).Text)
+            ModuleId = Val(SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag)
+            settingNo = Val(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value)
+            SettingName = Trim(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text)
             ' The setting number comes from the cell value, so "Add New" (0) cannot be deleted.
             If settingNo <= 0 Then
                 XtraMessageBox.Show("No Setting Has Been Selected To Delete", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -215,7 +215,7 @@ AddParam:
             conn.Close()
             t = Nothing
             conn = Nothing
-            XtraMessageBox.Show("Setting : " & SpModule.ActiveSheet.Cells(1, 1).Text & " have been deleted successfully", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            XtraMessageBox.Show("Setting : " & SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text & " have been deleted successfully", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
             ' Reloads the screen so the deleted setting disappears from the list.
             Me.InitializeAll(False)
         Catch ex As Exception
@@ -260,7 +260,7 @@ AddParam:
             Dim ipParams As New MyParameterCollection
             Dim rID As Integer
             Dim ds As DataSet
-            rID = Val(SpModule.ActiveSheet.Cells(0, 1).Tag)
+            rID = Val(SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag)
             ipParams.Add(New MyParameter("@ReportId", rID))
             ipParams.Add(New MyParameter("@Procmode", selectmode))
             ' The list of layouts is fetched for this report id and for the current selectmode.
@@ -291,17 +291,17 @@ AddParam:
             Combo.Editable = True
             Combo.Items = SettingValues
             Combo.ItemData = SettingData
-            SpModule.ActiveSheet.Cells(1, 1).CellType = Combo
+            SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).CellType = Combo
             ' The default setting, or "Add New" when none is flagged, is selected only when
             ' loading from the report. Otherwise the current cell value is left as it is.
             If IsloadFromReport Then
                 If defValue <> -1 Then
-                    SpModule.ActiveSheet.Cells(1, 1).Value = ds.Tables(0).Rows(defValue)("SettingNo")
-                    SpModule.ActiveSheet.Cells(1, 1).Tag = ds.Tables(0).Rows(defValue)("SettingNo")
+                    SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value = ds.Tables(0).Rows(defValue)("SettingNo")
+                    SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Tag = ds.Tables(0).Rows(defValue)("SettingNo")
                 Else
-                    SpModule.ActiveSheet.Cells(1, 1).Value = 0
-                    SpModule.ActiveSheet.Cells(1, 1).Tag = 0
-                    SpModule.ActiveSheet.Cells(1, 1).Text = "Add New"
+                    SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value = 0
+                    SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Tag = 0
+                    SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text = "Add New"
                 End If
             End If
         Catch ex As Exception

@@ -12,7 +12,7 @@ Partial Public Class ReportsPrintSettings
     Private Sub LoadDetailSection()
         Try
             ' Val turns a non-numeric tag into 0.
-            Dim Rid As Integer = Val(SpModule.ActiveSheet.Cells(0, 1).Tag)
+            Dim Rid As Integer = Val(SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag)
             ' Doubling quotes keeps a selectmode that contains an apostrophe inside the SQL
             ' literal.
             Dim sqlstr As String = "Select * From reportaction Where Reportid = " & Rid & " and selectmode='" & Replace(selectmode, "'", "''") & "'"
@@ -52,7 +52,7 @@ Partial Public Class ReportsPrintSettings
             If sProcedureName = "" Then Exit Sub
 
             DsPRINT = New DataSet
-            If SpModule.ActiveSheet.Cells(0, 1).Tag = 198 AndAlso Not ReportParams Is Nothing Then
+            If SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag = 198 AndAlso Not ReportParams Is Nothing Then
 
                 Dim par As MyParameter
                 For Each par In ReportParams
@@ -268,32 +268,32 @@ Partial Public Class ReportsPrintSettings
 
             ' If this cell is not a combo box, the cast throws and the rest of initialization is
             ' skipped.
-            Dim combo As FarPoint.Win.Spread.CellType.ComboBoxCellType = SpModule.ActiveSheet.Cells(1, 1).CellType
+            Dim combo As FarPoint.Win.Spread.CellType.ComboBoxCellType = SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).CellType
             combo.Editable = True
             ' The paper name must be set before LoadPaperHeightAndWidth, which looks it up by this
             ' text.
-            spr.Cells(0, 1).Text = "A4"
+            spr.Cells(ROW_PAPER_KIND, 1).Text = "A4"
             LoadPaperHeightAndWidth()
 
-            spr.Cells(3, 1).Value = PAPER_ORIENTATION.PORTRAIT
-            spr.Cells(3, 1).Text = "Portrait"
+            spr.Cells(ROW_PAPER_ORIENTATION, 1).Value = PAPER_ORIENTATION.PORTRAIT
+            spr.Cells(ROW_PAPER_ORIENTATION, 1).Text = "Portrait"
 
-            spr.Cells(0, 3).Text = 0.2 'left margin
-            spr.Cells(1, 3).Text = 0.2 'right margin
-            spr.Cells(2, 3).Text = 0.2 'top margin
-            spr.Cells(3, 3).Text = 0.2 'bottom margin
+            spr.Cells(ROW_TOP_MARGIN, 3).Text = 0.2
+            spr.Cells(ROW_BOTTOM_MARGIN, 3).Text = 0.2
+            spr.Cells(ROW_LEFT_MARGIN, 3).Text = 0.2
+            spr.Cells(ROW_RIGHT_MARGIN, 3).Text = 0.2
 
             'clearing the messages in the header and footer spreads
             With SpHeaderMessage.ActiveSheet
-                .Cells(0, 0).Text = ""
-                .Cells(1, 0).Text = ""
-                .Cells(2, 0).Text = ""
+                .Cells(0, COL_MESSAGE).Text = ""
+                .Cells(1, COL_MESSAGE).Text = ""
+                .Cells(2, COL_MESSAGE).Text = ""
             End With
 
             With SpFooterMessage.ActiveSheet
-                .Cells(0, 0).Text = ""
-                .Cells(1, 0).Text = ""
-                .Cells(2, 0).Text = ""
+                .Cells(0, COL_MESSAGE).Text = ""
+                .Cells(1, COL_MESSAGE).Text = ""
+                .Cells(2, COL_MESSAGE).Text = ""
             End With
 
             ' This runs after the header and footer sheets are cleared, because GetDataSet sizes
@@ -315,20 +315,20 @@ Partial Public Class ReportsPrintSettings
             pg = pd.DefaultPageSettings
             ps = pg.PrinterSettings
             Dim flag As Boolean
-            Dim papername As String = spPageSettings.ActiveSheet.Cells(0, 1).Text
+            Dim papername As String = spPageSettings.ActiveSheet.Cells(ROW_PAPER_KIND, 1).Text
             ' The size cells are unlocked first, so an unknown paper name leaves them editable; a
             ' match locks them again.
-            spPageSettings.ActiveSheet.Cells(1, 1).Locked = False
-            spPageSettings.ActiveSheet.Cells(2, 1).Locked = False
+            spPageSettings.ActiveSheet.Cells(ROW_PAPER_HEIGHT, 1).Locked = False
+            spPageSettings.ActiveSheet.Cells(ROW_PAPER_WIDTH, 1).Locked = False
             For Each p In ps.PaperSizes
                 If p.PaperName = papername Then
-                    spPageSettings.ActiveSheet.Cells(0, 1).Text = papername
+                    spPageSettings.ActiveSheet.Cells(ROW_PAPER_KIND, 1).Text = papername
                     ' PaperSize sizes are in hundredths of an inch, so dividing by 100 gives
                     ' inches; for example 827 x 1169 becomes 8.27 x 11.69.
-                    spPageSettings.ActiveSheet.Cells(1, 1).Text = p.Height / 100
-                    spPageSettings.ActiveSheet.Cells(2, 1).Text = p.Width / 100
-                    spPageSettings.ActiveSheet.Cells(1, 1).Locked = True
-                    spPageSettings.ActiveSheet.Cells(2, 1).Locked = True
+                    spPageSettings.ActiveSheet.Cells(ROW_PAPER_HEIGHT, 1).Text = p.Height / 100
+                    spPageSettings.ActiveSheet.Cells(ROW_PAPER_WIDTH, 1).Text = p.Width / 100
+                    spPageSettings.ActiveSheet.Cells(ROW_PAPER_HEIGHT, 1).Locked = True
+                    spPageSettings.ActiveSheet.Cells(ROW_PAPER_WIDTH, 1).Locked = True
                     flag = True
                     Exit For
                 End If

@@ -103,7 +103,7 @@ Partial Public Class ReportsPrintSettings
                 lstcbo.Items = arrPaper
                 lstcbo.ItemData = arrVal
                 lstcbo.EditorValue = EditorValue.ItemData
-                .Cells(0, 1).CellType = lstcbo
+                .Cells(ROW_PAPER_KIND, 1).CellType = lstcbo
 
                 lstcbo = New ComboBoxCellType
                 lstcbo.Items = New String() {"Portrait", "Landscape"}
@@ -111,7 +111,7 @@ Partial Public Class ReportsPrintSettings
                 ' Portrait and "1" for Landscape.
                 lstcbo.ItemData = New String() {0, 1}
                 lstcbo.EditorValue = EditorValue.ItemData
-                .Cells(3, 1).CellType = lstcbo
+                .Cells(ROW_PAPER_ORIENTATION, 1).CellType = lstcbo
 
 
             End With
@@ -119,23 +119,23 @@ Partial Public Class ReportsPrintSettings
 
             ' The tag keeps the report id. A nonzero Val of this tag is what later triggers
             ' InitializeAll, so a report id of 0 skips initialization.
-            SpModule.ActiveSheet.Cells(0, 1).Tag = Reportid
+            SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag = Reportid
 
             If Not CStr(Reportid) = "" Then
                 ' The title comes from the report settings for this id. The cell is locked so the
                 ' report cannot be changed on this form.
                 Dim rep As New ReportsSetting("Reportid=" & Reportid, UserCon, Nothing, False)
-                SpModule.ActiveSheet.Cells(0, 1).Text = rep.ReportTitle
-                SpModule.ActiveSheet.Cells(0, 1).Locked = True
+                SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Text = rep.ReportTitle
+                SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Locked = True
             End If
 
-            SpModule.ActiveSheet.SetActiveCell(0, 1)
+            SpModule.ActiveSheet.SetActiveCell(ROW_MODULE, COL_MODULE)
 
             SpModule.FindForm()
             SetFocusIndicator(SpModule)
-            ' SetActiveCell(0, 1) just ran, so this branch normally runs. Load passes True to
+            ' SetActiveCell(ROW_MODULE, COL_MODULE) just ran, so this branch normally runs. Load passes True to
             ' InitializeAll, while the Enter key passes False.
-            If SpModule.ActiveSheet.ActiveRowIndex = 0 And SpModule.ActiveSheet.ActiveColumnIndex = 1 Then
+            If SpModule.ActiveSheet.ActiveRowIndex = ROW_MODULE And SpModule.ActiveSheet.ActiveColumnIndex = COL_MODULE Then
                 If Val(SpModule.ActiveSheet.Cells(SpModule.ActiveSheet.ActiveRowIndex, SpModule.ActiveSheet.ActiveColumnIndex).Tag) Then
                     InitializeAll(True)
                 End If
@@ -151,10 +151,10 @@ Partial Public Class ReportsPrintSettings
 
                 ' DirectCast throws if the setting cell is not a combo. The inner handler shows
                 ' the error and load carries on.
-                cboCell = DirectCast(SpModule.ActiveSheet.Cells(1, 1).CellType, CellType.ComboBoxCellType)
+                cboCell = DirectCast(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).CellType, CellType.ComboBoxCellType)
                 ' "Add New" means no saved setting is chosen yet, so the default box starts
                 ' unchecked.
-                If SpModule.ActiveSheet.Cells(1, 1).Text = "Add New" Then
+                If SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text = "Add New" Then
                     chkDefault.Checked = False
                 Else
                     ' For a saved setting, the combo is locked to its list and returns item data
@@ -175,7 +175,7 @@ Partial Public Class ReportsPrintSettings
             SpModule.FindForm()
             SpModule.Select()
             ' Load ends with focus on the setting-name cell.
-            SpModule.ActiveSheet.SetActiveCell(1, 1)
+            SpModule.ActiveSheet.SetActiveCell(ROW_SETTING, COL_SETTING)
             SetFocusIndicator(SpModule)
         Catch ex As Exception
             XtraMessageBox.Show(Fennoren.Win.DShopaid.Helper.Util.FormatErrorMessage(ex, ErrorMsgFormat.Detailed), MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -207,7 +207,7 @@ Partial Public Class ReportsPrintSettings
     Private Sub spPageSettings_Change(ByVal sender As Object, ByVal e As FarPoint.Win.Spread.ChangeEventArgs) Handles spPageSettings.Change
         Try
             ' Only a change to the paper-size cell refreshes height and width.
-            If e.Row = 0 And e.Column = 1 Then
+            If e.Row = ROW_PAPER_KIND And e.Column = 1 Then
                 LoadPaperHeightAndWidth()
             End If
 
@@ -229,7 +229,7 @@ Partial Public Class ReportsPrintSettings
             ' Advancing past the last module cell jumps to the paper-size cell of the
             ' page-settings spread.
             If e.AdvanceNext Then
-                spPageSettings.ActiveSheet.SetActiveCell(0, 1)
+                spPageSettings.ActiveSheet.SetActiveCell(ROW_PAPER_KIND, 1)
                 spPageSettings.Focus()
             End If
         Catch ex As Exception
@@ -241,7 +241,7 @@ Partial Public Class ReportsPrintSettings
 
     Private Sub SpModule_ComboCloseUp(ByVal sender As Object, ByVal e As FarPoint.Win.Spread.EditorNotifyEventArgs) Handles SpModule.ComboCloseUp
         Try
-            If e.Row = 1 And e.Column = 1 Then
+            If e.Row = ROW_SETTING And e.Column = COL_SETTING Then
                 Dim cboCell As ComboBoxCellType
                 cboCell = DirectCast(SpModule.ActiveSheet.Cells(e.Row, e.Column).CellType, CellType.ComboBoxCellType)
 
@@ -290,7 +290,7 @@ Partial Public Class ReportsPrintSettings
             ' Pressing Enter on the report cell reinitializes the form, but only when the report
             ' id tag is nonzero.
             If e.KeyCode = Keys.Enter Then
-                If SpModule.ActiveSheet.ActiveRowIndex = 0 And SpModule.ActiveSheet.ActiveColumnIndex = 1 Then
+                If SpModule.ActiveSheet.ActiveRowIndex = ROW_MODULE And SpModule.ActiveSheet.ActiveColumnIndex = COL_MODULE Then
                     If Val(SpModule.ActiveSheet.Cells(SpModule.ActiveSheet.ActiveRowIndex, SpModule.ActiveSheet.ActiveColumnIndex).Tag) Then
                         InitializeAll(False)
                     End If
@@ -404,7 +404,7 @@ Partial Public Class ReportsPrintSettings
                 SpImport.ActiveSheet.Cells(i, 1).Tag = ""
 
             Next
-            SpImport.ActiveSheet.SetActiveCell(0, 0)
+            SpImport.ActiveSheet.SetActiveCell(ROW_IMP_FILE1, 0)
             SpImport.Focus()
 
         Catch ex As Exception
@@ -441,10 +441,10 @@ Partial Public Class ReportsPrintSettings
     ''' </summary>
     Private Sub ClearImportSpread()
         Try
-            SpImport.ActiveSheet.Cells(0, 1).Text = ""
-            SpImport.ActiveSheet.Cells(1, 1).Text = ""
-            SpImport.ActiveSheet.Cells(0, 1).Tag = ""
-            SpImport.ActiveSheet.Cells(1, 1).Tag = ""
+            SpImport.ActiveSheet.Cells(ROW_IMP_FILE1, 1).Text = ""
+            SpImport.ActiveSheet.Cells(ROW_IMP_FILE2, 1).Text = ""
+            SpImport.ActiveSheet.Cells(ROW_IMP_FILE1, 1).Tag = ""
+            SpImport.ActiveSheet.Cells(ROW_IMP_FILE2, 1).Tag = ""
         Catch ex As Exception
             XtraMessageBox.Show(Fennoren.Win.DShopaid.Helper.Util.FormatErrorMessage(ex, ErrorMsgFormat.Detailed), MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -455,9 +455,9 @@ Partial Public Class ReportsPrintSettings
         Try
             ' Rows 0 and 1 open a file picker and row 5 runs the import, so the import spread's
             ' row layout must stay fixed.
-            If e.Row = 0 Or e.Row = 1 Then
+            If e.Row = ROW_IMP_FILE1 Or e.Row = ROW_IMP_FILE2 Then
                 SelectImportFile()
-            ElseIf e.Row = 5 Then
+            ElseIf e.Row = ROW_IMP_IMPORT Then
                 ImportSelectedFile()
             End If
 

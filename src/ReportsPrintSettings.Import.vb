@@ -63,14 +63,14 @@ Partial Public Class ReportsPrintSettings
                 ' The Tag of row 2 holds the report id set by SelectImportFile; Val yields 0 if it
                 ' is empty. Row 3 shows the setting name read from the file, and row 4 is the name
                 ' to save under.
-                ImportReportID = Val(SpImport.ActiveSheet.Cells(2, 1).Tag)
-                ID = SpImport.ActiveSheet.Cells(2, 1).Text
-                Selector = SpImport.ActiveSheet.Cells(3, 1).Text
-                SettingName = SpImport.ActiveSheet.Cells(4, 1).Text
+                ImportReportID = Val(SpImport.ActiveSheet.Cells(ROW_IMP_MODULE, 1).Tag)
+                ID = SpImport.ActiveSheet.Cells(ROW_IMP_MODULE, 1).Text
+                Selector = SpImport.ActiveSheet.Cells(ROW_IMP_SETTING, 1).Text
+                SettingName = SpImport.ActiveSheet.Cells(ROW_IMP_SAVEAS, 1).Text
                 ' An empty name stops here, before any connection is opened.
                 If SettingName = "" Then
                     XtraMessageBox.Show("Enter The Setting Name To Save", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    SpImport.ActiveSheet.SetActiveCell(4, 1)
+                    SpImport.ActiveSheet.SetActiveCell(ROW_IMP_SAVEAS, 1)
                     SpImport.Focus()
                     Exit Sub
                 End If
@@ -105,14 +105,14 @@ Partial Public Class ReportsPrintSettings
                             XtraMessageBox.Show("Setting Name '" & SettingName & "' Has Already Found As Default Setting" & vbNewLine & _
                                     "So You Can't Overwrite This Setting" & vbNewLine & _
                                     "Please Give Some Other Name To Save Setting", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                            SpImport.ActiveSheet.SetActiveCell(4, 1)
+                            SpImport.ActiveSheet.SetActiveCell(ROW_IMP_SAVEAS, 1)
                             SpImport.Focus()
                             Exit Sub
                         End If
                         ' No is the default button, so pressing Enter does not overwrite.
                         If XtraMessageBox.Show("Setting Name '" & SettingName & "' Already Found" & vbNewLine & _
                             "Do You Want To Overwrite?", MsgHeader, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then
-                            SpImport.ActiveSheet.SetActiveCell(4, 1)
+                            SpImport.ActiveSheet.SetActiveCell(ROW_IMP_SAVEAS, 1)
                             SpImport.Focus()
                             Exit Sub
                         End If
@@ -134,9 +134,9 @@ Partial Public Class ReportsPrintSettings
                 ' number computed for this import.
                 For counter = 1 To 2
                     If counter = 1 Then
-                        cnt = 0
+                        cnt = ROW_IMP_FILE1
                     Else
-                        cnt = 1
+                        cnt = ROW_IMP_FILE2
                     End If
                     If counter = 1 Then
                         TableName = "reportssprintsettingscustomized"
@@ -251,16 +251,16 @@ Partial Public Class ReportsPrintSettings
                         Exit Sub
                     End If
                     With SpImport.ActiveSheet
-                        .Cells(0, 1).Text = "1-" & strFileName & ".Txt"
-                        .Cells(1, 1).Text = "2-" & strFileName & ".Txt"
+                        .Cells(ROW_IMP_FILE1, 1).Text = "1-" & strFileName & ".Txt"
+                        .Cells(ROW_IMP_FILE2, 1).Text = "2-" & strFileName & ".Txt"
                         ' The Tags keep the full paths, which ImportSelectedFile reads back when
                         ' it inserts the rows.
-                        .Cells(0, 1).Tag = DFP
-                        .Cells(1, 1).Tag = ExtFileName
+                        .Cells(ROW_IMP_FILE1, 1).Tag = DFP
+                        .Cells(ROW_IMP_FILE2, 1).Tag = ExtFileName
 
                         If Not Ds1 Is Nothing Then Ds1.Dispose()
                         Ds1 = New DataSet("ReportssPrintSettings")
-                        Ds1.ReadXml(.Cells(0, 1).Tag)
+                        Ds1.ReadXml(.Cells(ROW_IMP_FILE1, 1).Tag)
 
                         ' Only the first row of each file is read.
                         FileReportID = Ds1.Tables(0).Rows(0).Item("reportid").ToString
@@ -268,7 +268,7 @@ Partial Public Class ReportsPrintSettings
                         SetNO = Ds1.Tables(0).Rows(0).Item("SettingNo").ToString
                         If Not Ds2 Is Nothing Then Ds1.Dispose()
                         Ds2 = New DataSet("ReportsPrintDesign")
-                        Ds2.ReadXml(.Cells(1, 1).Tag)
+                        Ds2.ReadXml(.Cells(ROW_IMP_FILE2, 1).Tag)
                         SetNoNew = Ds2.Tables(0).Rows(0).Item("SettingNo").ToString
 
                         ' Both files must carry the same SettingNo, compared as text, or they
@@ -284,11 +284,11 @@ Partial Public Class ReportsPrintSettings
                             ' The report comes from this form's Reportid, not from the report id
                             ' inside the file. Its title is shown and its id is kept in the Tag.
                             objReportSetting = New Data4Sql.ReportsSetting("Reportid=" & Reportid, Fennoren.Win.DShopaid.Helper.Util.UserCon, Nothing, False)
-                            .Cells(2, 1).Text = objReportSetting.ReportTitle
-                            .Cells(2, 1).Tag = objReportSetting.ReportId
-                            .Cells(2, 1).Locked = True
+                            .Cells(ROW_IMP_MODULE, 1).Text = objReportSetting.ReportTitle
+                            .Cells(ROW_IMP_MODULE, 1).Tag = objReportSetting.ReportId
+                            .Cells(ROW_IMP_MODULE, 1).Locked = True
                         End If
-                        .Cells(3, 1).Text = SettingName
+                        .Cells(ROW_IMP_SETTING, 1).Text = SettingName
 
                     End With
                 End If
@@ -340,11 +340,11 @@ Partial Public Class ReportsPrintSettings
                 ' The module sheet is put into its "Add New" state (value and tag 0) before
                 ' InitializeAll runs. The typed name is written only afterwards, then SaveSetting
                 ' is called.
-                SpModule.ActiveSheet.Cells(1, 1).Value = 0
-                SpModule.ActiveSheet.Cells(1, 1).Tag = 0
-                SpModule.ActiveSheet.Cells(1, 1).Text = "Add New"
+                SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value = 0
+                SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Tag = 0
+                SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text = "Add New"
                 InitializeAll(False)
-                SpModule.ActiveSheet.Cells(1, 1).Text = sprImportDos.ActiveSheet.Cells(1, 1).Text
+                SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text = sprImportDos.ActiveSheet.Cells(1, 1).Text
                 Call SaveSetting(False, True)
             Else
                 XtraMessageBox.Show("Enter Valid SettingName to Save", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -446,11 +446,11 @@ Partial Public Class ReportsPrintSettings
             If Asc(e.KeyChar) = 13 Then
                 If sprImportDos.ActiveSheet.ActiveRowIndex = 2 Then
                     If sprImportDos.ActiveSheet.Cells(1, 1).Text <> "" Then
-                        SpModule.ActiveSheet.Cells(1, 1).Value = 0
-                        SpModule.ActiveSheet.Cells(1, 1).Tag = 0
-                        SpModule.ActiveSheet.Cells(1, 1).Text = "Add New"
+                        SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value = 0
+                        SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Tag = 0
+                        SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text = "Add New"
                         InitializeAll(False)
-                        SpModule.ActiveSheet.Cells(1, 1).Text = sprImportDos.ActiveSheet.Cells(1, 1).Text
+                        SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text = sprImportDos.ActiveSheet.Cells(1, 1).Text
                         Call SaveSetting(False, True)
                     Else
                         XtraMessageBox.Show("Enter Valid SettingName to Save", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)

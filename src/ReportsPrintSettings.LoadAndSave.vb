@@ -32,9 +32,9 @@ Partial Public Class ReportsPrintSettings
                 ToolBar1.Buttons(5).Enabled = True
             End If
             ' The report id is kept in the cell Tag, not in its text.
-            Reportid = Val(SpModule.ActiveSheet.Cells(0, 1).Tag)
-            Isdefault = CShort(Val(SpModule.ActiveSheet.Cells(1, 1).Value))
-            settingname = Trim(SpModule.ActiveSheet.Cells(1, 1).Text)
+            Reportid = Val(SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag)
+            Isdefault = CShort(Val(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value))
+            settingname = Trim(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text)
             ' A zero value in the setting cell means no stored setting is chosen.
             If Isdefault = 0 Then ' As no settings exists, initialize all the values as default
                 InitializeAll(False)
@@ -95,14 +95,14 @@ Partial Public Class ReportsPrintSettings
         Dim spFoot As FarPoint.Win.Spread.SheetView
         Try
             spHead = SpHeaderMessage.ActiveSheet
-            spHead.Cells(0, 0).Text = RptPrint.headermessage1
-            spHead.Cells(1, 0).Text = RptPrint.headermessage2
-            spHead.Cells(2, 0).Text = RptPrint.headermessage3
+            spHead.Cells(0, COL_MESSAGE).Text = RptPrint.headermessage1
+            spHead.Cells(1, COL_MESSAGE).Text = RptPrint.headermessage2
+            spHead.Cells(2, COL_MESSAGE).Text = RptPrint.headermessage3
             spHead = Nothing
             spFoot = SpFooterMessage.ActiveSheet
-            spFoot.Cells(0, 0).Text = RptPrint.footermessage1
-            spFoot.Cells(1, 0).Text = RptPrint.footermessage2
-            spFoot.Cells(2, 0).Text = RptPrint.footermessage3
+            spFoot.Cells(0, COL_MESSAGE).Text = RptPrint.footermessage1
+            spFoot.Cells(1, COL_MESSAGE).Text = RptPrint.footermessage2
+            spFoot.Cells(2, COL_MESSAGE).Text = RptPrint.footermessage3
             spFoot = Nothing
         Catch ex As Exception
             DevExpress.XtraEditors.XtraMessageBox.Show(Util.FormatErrorMessage(ex, ErrorMsgFormat.Detailed), MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -116,28 +116,28 @@ Partial Public Class ReportsPrintSettings
         Dim memsize As String
         Try
             PrintPaper = Rep.PaperKind
-            Me.spPageSettings.ActiveSheet.Cells(0, 1).Text = PrintPaper.ToString
+            Me.spPageSettings.ActiveSheet.Cells(ROW_PAPER_KIND, 1).Text = PrintPaper.ToString
 
             ' Only a Custom paper kind shows the size stored in the report. Named kinds get their
             ' size from LoadPaperHeightAndWidth.
-            If Me.spPageSettings.ActiveSheet.Cells(0, 1).Text.ToUpper() = "CUSTOM" Then
+            If Me.spPageSettings.ActiveSheet.Cells(ROW_PAPER_KIND, 1).Text.ToUpper() = "CUSTOM" Then
                 ' Report sizes and margins are divided by 100 for display, e.g. a height of 1100
                 ' shows as 11.
-                Me.spPageSettings.ActiveSheet.Cells(1, 1).Text = Rep.PageSize.Height / 100
-                Me.spPageSettings.ActiveSheet.Cells(2, 1).Text = Rep.PageSize.Width / 100
+                Me.spPageSettings.ActiveSheet.Cells(ROW_PAPER_HEIGHT, 1).Text = Rep.PageSize.Height / 100
+                Me.spPageSettings.ActiveSheet.Cells(ROW_PAPER_WIDTH, 1).Text = Rep.PageSize.Width / 100
             Else
                 LoadPaperHeightAndWidth()
             End If
             If Rep.Landscape Then
                 ' The orientation cell holds 1 for landscape and 0 for portrait.
-                Me.spPageSettings.ActiveSheet.Cells(3, 1).Value = 1
+                Me.spPageSettings.ActiveSheet.Cells(ROW_PAPER_ORIENTATION, 1).Value = 1
             Else
-                Me.spPageSettings.ActiveSheet.Cells(3, 1).Value = 0
+                Me.spPageSettings.ActiveSheet.Cells(ROW_PAPER_ORIENTATION, 1).Value = 0
             End If
-            Me.spPageSettings.ActiveSheet.Cells(0, 3).Text = Rep.Margins.Top / 100
-            Me.spPageSettings.ActiveSheet.Cells(1, 3).Text = Rep.Margins.Bottom / 100
-            Me.spPageSettings.ActiveSheet.Cells(2, 3).Text = Rep.Margins.Left / 100
-            Me.spPageSettings.ActiveSheet.Cells(3, 3).Text = Rep.Margins.Right / 100
+            Me.spPageSettings.ActiveSheet.Cells(ROW_TOP_MARGIN, 3).Text = Rep.Margins.Top / 100
+            Me.spPageSettings.ActiveSheet.Cells(ROW_BOTTOM_MARGIN, 3).Text = Rep.Margins.Bottom / 100
+            Me.spPageSettings.ActiveSheet.Cells(ROW_LEFT_MARGIN, 3).Text = Rep.Margins.Left / 100
+            Me.spPageSettings.ActiveSheet.Cells(ROW_RIGHT_MARGIN, 3).Text = Rep.Margins.Right / 100
 
             memsize = ""
             Detail = Rep.Bands(DevExpress.XtraReports.UI.BandKind.Detail)
@@ -165,10 +165,10 @@ Partial Public Class ReportsPrintSettings
         Dim sb As StringBuilder
         Try
             ' A zero id means no report has been chosen yet.
-            Reportid = Val(SpModule.ActiveSheet.Cells(0, 1).Tag)
+            Reportid = Val(SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag)
             If Reportid = 0 Then
                 DevExpress.XtraEditors.XtraMessageBox.Show("Select the Reports and Setting to Save", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                SpModule.ActiveSheet.SetActiveCell(0, 1)
+                SpModule.ActiveSheet.SetActiveCell(ROW_MODULE, COL_MODULE)
                 SpModule.Focus()
                 Exit Sub
             End If
@@ -178,24 +178,24 @@ Partial Public Class ReportsPrintSettings
                 SettingNo = 0
                 SettingName = InputBox("Enter the setting name ", MsgHeader)
             Else
-                SettingNo = CInt(Val(SpModule.ActiveSheet.Cells(1, 1).Value))
-                If Val(SpModule.ActiveSheet.Cells(1, 1).Value) = 0 Then
+                SettingNo = CInt(Val(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value))
+                If Val(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value) = 0 Then
                     SettingNo = 0
                 End If
 
                 ' "Add New" is the placeholder entry of the setting list and cannot be saved as a
                 ' name.
-                If Trim(SpModule.ActiveSheet.Cells(1, 1).Text = "") Or Trim(SpModule.ActiveSheet.Cells(1, 1).Text) = "Add New" Then
+                If Trim(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text = "") Or Trim(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text) = "Add New" Then
                     DevExpress.XtraEditors.XtraMessageBox.Show("Enter the Setting Name to Save", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    SpModule.ActiveSheet.SetActiveCell(1, 1)
+                    SpModule.ActiveSheet.SetActiveCell(ROW_SETTING, COL_SETTING)
                     SpModule.Focus()
                     Exit Sub
                 End If
-                SettingName = Trim(SpModule.ActiveSheet.Cells(1, 1).Text)
+                SettingName = Trim(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text)
                 ' DEFAULT is kept for the base setting and cannot be saved from here.
                 If UCase(SettingName) = "DEFAULT" Then
                     DevExpress.XtraEditors.XtraMessageBox.Show("Enter the Valid Setting Name to Save", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    SpModule.ActiveSheet.SetActiveCell(1, 1)
+                    SpModule.ActiveSheet.SetActiveCell(ROW_SETTING, COL_SETTING)
                     SpModule.Focus()
                     Exit Sub
                 End If
@@ -227,7 +227,7 @@ Partial Public Class ReportsPrintSettings
                     ' This lookup runs on Util.UserCon, not on the open transaction.
                     SettingDetails = New Data4Sql.reportssprintsettingsCustomized("SettingName='" & SqlText(SettingName) & "' And Reportid=" & Reportid & " And Selectmode='" & SqlText(selectmode) & "'", Util.UserCon, Nothing, False)
                     DevExpress.XtraEditors.XtraMessageBox.Show(SettingName & " is Already Exists", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                    SpModule.ActiveSheet.SetActiveCell(1, 1)
+                    SpModule.ActiveSheet.SetActiveCell(ROW_SETTING, COL_SETTING)
                     SpModule.Focus()
                     stpsr.Rollback()
                     Con.Close()
@@ -254,7 +254,7 @@ Partial Public Class ReportsPrintSettings
                     ' The new number is one past the highest number for this report and
                     ' selectmode, e.g. a last number of 4 gives 5. It is read inside the
                     ' transaction.
-                    SettingNo = Data4Sql.reportssprintsettingsCustomized.GetLastSettingNo(Val(SpModule.ActiveSheet.Cells(0, 1).Tag), selectmode, Con, stpsr) + 1
+                    SettingNo = Data4Sql.reportssprintsettingsCustomized.GetLastSettingNo(Val(SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag), selectmode, Con, stpsr) + 1
                 End If
             Else
                 If UCase(SettingName) <> "DEFAULT" Then
@@ -266,12 +266,12 @@ Partial Public Class ReportsPrintSettings
             SettingDetails.settingname = SettingName
             SettingDetails.reportid = CInt(Reportid)
             SettingDetails.selectmode = selectmode
-            SettingDetails.headermessage1 = SpHeaderMessage.ActiveSheet.Cells(0, 0).Text
-            SettingDetails.headermessage2 = SpHeaderMessage.ActiveSheet.Cells(1, 0).Text
-            SettingDetails.headermessage3 = SpHeaderMessage.ActiveSheet.Cells(2, 0).Text
-            SettingDetails.footermessage1 = SpFooterMessage.ActiveSheet.Cells(0, 0).Text
-            SettingDetails.footermessage2 = SpFooterMessage.ActiveSheet.Cells(1, 0).Text
-            SettingDetails.footermessage3 = SpFooterMessage.ActiveSheet.Cells(2, 0).Text
+            SettingDetails.headermessage1 = SpHeaderMessage.ActiveSheet.Cells(0, COL_MESSAGE).Text
+            SettingDetails.headermessage2 = SpHeaderMessage.ActiveSheet.Cells(1, COL_MESSAGE).Text
+            SettingDetails.headermessage3 = SpHeaderMessage.ActiveSheet.Cells(2, COL_MESSAGE).Text
+            SettingDetails.footermessage1 = SpFooterMessage.ActiveSheet.Cells(0, COL_MESSAGE).Text
+            SettingDetails.footermessage2 = SpFooterMessage.ActiveSheet.Cells(1, COL_MESSAGE).Text
+            SettingDetails.footermessage3 = SpFooterMessage.ActiveSheet.Cells(2, COL_MESSAGE).Text
 
 
             Dim Condition As String = "SettingNo = " & SettingDetails.settingno & " And Reportid = " & SettingDetails.reportid
@@ -295,9 +295,9 @@ Partial Public Class ReportsPrintSettings
             ' (e.g. 79 gives 790), saves no layout. This branch does not commit, and the setting
             ' cell returns to "Add New", which the reload below keeps.
             If newsetting And IsDosSetting AndAlso ((isvalidsetting = False) Or (Val(Tlength * MAX_DETAIL_ROWS_DISPLAY) > 780)) Then
-                SpModule.ActiveSheet.Cells(1, 1).Value = 0
-                SpModule.ActiveSheet.Cells(1, 1).Tag = 0
-                SpModule.ActiveSheet.Cells(1, 1).Text = "Add New"
+                SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value = 0
+                SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Tag = 0
+                SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text = "Add New"
                 SettingName = "Add New" : SettingNo = 0
             Else
                 ' Set the print design
@@ -336,8 +336,8 @@ Partial Public Class ReportsPrintSettings
             ' saved. It then raises the close-up handler so the dialog reloads the setting as if
             ' the user had picked it.
             LoadSettingName(False)
-            SpModule.ActiveSheet.Cells(1, 1).Text = SettingName
-            SpModule.ActiveSheet.Cells(1, 1).Value = SettingNo
+            SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text = SettingName
+            SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value = SettingNo
             SpModule_ComboCloseUp(SpModule, New FarPoint.Win.Spread.EditorNotifyEventArgs(Nothing, SpModule, 1, 1))
 
         Catch ex As Exception

@@ -87,9 +87,9 @@ Partial Public Class ReportsPrintSettings
 
             ' The settings grid holds the paper name in cell (0,1), the height in (1,1) and
             ' the width in (2,1). Val turns non-numeric text into 0.
-            sPaperKind = Me.spPageSettings.ActiveSheet.Cells(0, 1).Text
-            dHeight = Val(Me.spPageSettings.ActiveSheet.Cells(1, 1).Text)
-            dWidth = Val(Me.spPageSettings.ActiveSheet.Cells(2, 1).Text)
+            sPaperKind = Me.spPageSettings.ActiveSheet.Cells(ROW_PAPER_KIND, 1).Text
+            dHeight = Val(Me.spPageSettings.ActiveSheet.Cells(ROW_PAPER_HEIGHT, 1).Text)
+            dWidth = Val(Me.spPageSettings.ActiveSheet.Cells(ROW_PAPER_WIDTH, 1).Text)
 
             'Load paper sizes from the current printer
             Dim printDoc As New System.Drawing.Printing.PrintDocument
@@ -124,7 +124,7 @@ Partial Public Class ReportsPrintSettings
 
             ' Only a value of 1 selects landscape; anything else, including an empty cell,
             ' gives portrait.
-            If (Val(Me.spPageSettings.ActiveSheet.Cells(3, 1).Value) = 1) Then
+            If (Val(Me.spPageSettings.ActiveSheet.Cells(ROW_PAPER_ORIENTATION, 1).Value) = 1) Then
                 Rep.Landscape = True
             Else
                 Rep.Landscape = False
@@ -132,10 +132,10 @@ Partial Public Class ReportsPrintSettings
 
             ' Margin column 3 holds top in row 0, bottom in row 1, left in row 2 and right in
             ' row 3, each scaled by 100, so 0.5 becomes 50.
-            Rep.Margins.Left = (Val(Me.spPageSettings.ActiveSheet.Cells(2, 3).Text) * 100)
-            Rep.Margins.Right = (Val(Me.spPageSettings.ActiveSheet.Cells(3, 3).Text) * 100)
-            Rep.Margins.Top = (Val(Me.spPageSettings.ActiveSheet.Cells(0, 3).Text) * 100)
-            Rep.Margins.Bottom = (Val(Me.spPageSettings.ActiveSheet.Cells(1, 3).Text) * 100)
+            Rep.Margins.Left = (Val(Me.spPageSettings.ActiveSheet.Cells(ROW_LEFT_MARGIN, 3).Text) * 100)
+            Rep.Margins.Right = (Val(Me.spPageSettings.ActiveSheet.Cells(ROW_RIGHT_MARGIN, 3).Text) * 100)
+            Rep.Margins.Top = (Val(Me.spPageSettings.ActiveSheet.Cells(ROW_TOP_MARGIN, 3).Text) * 100)
+            Rep.Margins.Bottom = (Val(Me.spPageSettings.ActiveSheet.Cells(ROW_BOTTOM_MARGIN, 3).Text) * 100)
         Catch ex As Exception
             DevExpress.XtraEditors.XtraMessageBox.Show(Util.FormatErrorMessage(ex), Me.MsgHeader, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
         End Try
