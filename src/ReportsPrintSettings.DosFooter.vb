@@ -19,11 +19,9 @@ Partial Public Class ReportsPrintSettings
 #Region "Report Design"
 
     Private Sub LoadDosFooter(ByVal RFooter As ReportFooterBand, ByVal PFooter As PageFooterBand)
-        Dim Tmr As Integer = 5
         'Report footer
         Try
             Dim Ds As New DataSet
-            Dim counter As Integer = 1
             Dim X, c As Integer
             ' Options for this report come first; if it has no type-7 rows, the shared defaults
             ' stored under reportid 0 are used instead.
@@ -33,14 +31,13 @@ Partial Public Class ReportsPrintSettings
             End If
             Dim DTable As New DevExpress.XtraReports.UI.XRTable
             Dim DTable0 As New DevExpress.XtraReports.UI.XRTable
-            Dim DSum2 As Boolean = False
+            Dim GrandTotalLabelSet As Boolean = False
             Dim DSum As Boolean = False
             DTable.BeginInit()
             DTable.CanGrow = False
 
             Dim DTr, DTr0, DTrg As DevExpress.XtraReports.UI.XRTableRow
             Dim DTd As DevExpress.XtraReports.UI.XRTableCell
-            Dim Tmware As Integer = 0
             Dim Gpage As DevExpress.XtraReports.UI.XRPageInfo
             DTr = New DevExpress.XtraReports.UI.XRTableRow
 
@@ -53,17 +50,17 @@ Partial Public Class ReportsPrintSettings
 
                         DTd = New DevExpress.XtraReports.UI.XRTableCell
                         DTd.Height = 20
-                        ' The stored width is in tenths of a unit, so a stored 12 gives a cell 120
-                        ' wide.
+                        ' The stored width is in characters, at 10 units each, so a stored 12
+                        ' gives a cell 120 wide.
                         DTd.Width = Val(DosDs.Tables(0).Rows(0).Item(DosDs.Tables(0).Columns(X).Caption)) * 10
-                        Tmware = Tmware + DTd.Width
 
                         ' The "Grand Total" label goes only into the first matched column whose
-                        ' format code is not 2, 3 or 4. DSum2 stops it from being repeated.
-                        If Not DSum2 And Not Val(DosDs.Tables(0).Rows(1).Item(DosDs.Tables(0).Columns(X).Caption)) = 2 And Not Val(DosDs.Tables(0).Rows(1).Item(DosDs.Tables(0).Columns(X).Caption)) = 3 And Not Val(DosDs.Tables(0).Rows(1).Item(DosDs.Tables(0).Columns(X).Caption)) = 4 Then
+                        ' format code is not 2, 3 or 4. GrandTotalLabelSet stops it from being
+                        ' repeated.
+                        If Not GrandTotalLabelSet And Not Val(DosDs.Tables(0).Rows(1).Item(DosDs.Tables(0).Columns(X).Caption)) = 2 And Not Val(DosDs.Tables(0).Rows(1).Item(DosDs.Tables(0).Columns(X).Caption)) = 3 And Not Val(DosDs.Tables(0).Rows(1).Item(DosDs.Tables(0).Columns(X).Caption)) = 4 Then
                             DTd.Text = "Grand Total"
                             DTd.TextAlignment = TextAlignment.MiddleCenter
-                            DSum2 = True
+                            GrandTotalLabelSet = True
                         End If
 
                         ' A total is only built when row 2 is 1. Code 2 is an unformatted sum, 3
@@ -75,20 +72,20 @@ Partial Public Class ReportsPrintSettings
                                 ' DataTable.ToString returns the table name, so the binding member
                                 ' reads "TableName.ColumnCaption".
                                 DTd.DataBindings.Add("Text", DsPRINT, DsPRINT.Tables(0).ToString & "." & DsPRINT.Tables(0).Columns(c).Caption)
-                                DirectCast(DTd, XRLabel).Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
-                                DirectCast(DTd, XRLabel).Summary.Running = SummaryRunning.Report
+                                DTd.Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
+                                DTd.Summary.Running = SummaryRunning.Report
                                 DTd.TextAlignment = TextAlignment.MiddleRight
                             ElseIf Val(DosDs.Tables(0).Rows(1).Item(DosDs.Tables(0).Columns(X).Caption)) = 3 Then
                                 DTd.DataBindings.Add("Text", DsPRINT, DsPRINT.Tables(0).ToString & "." & DsPRINT.Tables(0).Columns(c).Caption)
-                                DirectCast(DTd, XRLabel).Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
-                                DirectCast(DTd, XRLabel).Summary.Running = SummaryRunning.Report
-                                DirectCast(DTd, XRLabel).Summary.FormatString = "{0:0.00}"
+                                DTd.Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
+                                DTd.Summary.Running = SummaryRunning.Report
+                                DTd.Summary.FormatString = "{0:0.00}"
                                 DTd.TextAlignment = TextAlignment.MiddleRight
                             ElseIf Val(DosDs.Tables(0).Rows(1).Item(DosDs.Tables(0).Columns(X).Caption)) = 4 Then
                                 DTd.DataBindings.Add("Text", DsPRINT, DsPRINT.Tables(0).ToString & "." & DsPRINT.Tables(0).Columns(c).Caption)
-                                DirectCast(DTd, XRLabel).Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
-                                DirectCast(DTd, XRLabel).Summary.Running = SummaryRunning.Report
-                                DirectCast(DTd, XRLabel).Summary.FormatString = "{0:0.000}"
+                                DTd.Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
+                                DTd.Summary.Running = SummaryRunning.Report
+                                DTd.Summary.FormatString = "{0:0.000}"
                                 DTd.TextAlignment = TextAlignment.MiddleRight
                             End If
                         End If
@@ -248,13 +245,9 @@ Partial Public Class ReportsPrintSettings
     End Sub
 
     Private Sub LoadDosGroupHeader(ByVal grpheader As GroupHeaderBand, ByVal grpfooter As GroupFooterBand, ByVal GroupColName As String)
-        Dim Tmr As Integer = 5
         Try
             Dim DTable, DTable1 As New DevExpress.XtraReports.UI.XRTable
             Dim X, c As Integer
-            Dim DSum2 As Boolean = False
-            Dim counter As Integer = 1
-            Dim Tmware As Integer = 0
             DTable.Borders = BorderSide.All
             DTable.BeginInit()
             DTable.CanGrow = False
@@ -271,12 +264,11 @@ Partial Public Class ReportsPrintSettings
                     ' The group column is bound with a dd/MM/yy format, which only changes output
                     ' for date values.
                     DTd.DataBindings.Add("Text", DsPRINT, DsPRINT.Tables(0).ToString & "." & DsPRINT.Tables(0).Columns(c).Caption, "{0:dd/MM/yy}")
-                    DGroupField.FieldName = DsPRINT.Tables(0).Columns(c).Caption.ToString
+                    DGroupField.FieldName = DsPRINT.Tables(0).Columns(c).Caption
                     DGroupField.SortOrder = XRColumnSortOrder.Ascending
                     grpheader.GroupFields.Add(DGroupField)
 
                     DTd.CanGrow = False
-                    Tmware = Tmware + DTd.Width
                     DTr.Cells.Add(DTd)
                 End If
             Next
@@ -303,7 +295,6 @@ Partial Public Class ReportsPrintSettings
                         DTd0 = New DevExpress.XtraReports.UI.XRTableCell
                         DTd0.Height = 20
                         DTd0.Width = Val(DosDs.Tables(0).Rows(0).Item(DosDs.Tables(0).Columns(X).Caption)) * 10
-                        Tmware = Tmware + DTd0.Width
                         ' The "Sub Total" label sits in the grouped column's own cell rather than
                         ' in the first column.
                         If String.Compare(GroupColName, DsPRINT.Tables(0).Columns(c).Caption) = 0 Then
@@ -313,22 +304,22 @@ Partial Public Class ReportsPrintSettings
                         If Val(DosDs.Tables(0).Rows(2).Item(DosDs.Tables(0).Columns(X).Caption)) = 1 Then
                             If Val(DosDs.Tables(0).Rows(1).Item(DosDs.Tables(0).Columns(X).Caption)) = 2 Then
                                 DTd0.DataBindings.Add("Text", DsPRINT, DsPRINT.Tables(0).ToString & "." & DsPRINT.Tables(0).Columns(c).Caption)
-                                DirectCast(DTd0, XRLabel).Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
+                                DTd0.Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
                                 ' Running = Group resets these sums at each group, so each footer
                                 ' shows only that group's subtotal.
-                                DirectCast(DTd0, XRLabel).Summary.Running = SummaryRunning.Group
+                                DTd0.Summary.Running = SummaryRunning.Group
                                 DTd0.TextAlignment = TextAlignment.MiddleRight
                             ElseIf Val(DosDs.Tables(0).Rows(1).Item(DosDs.Tables(0).Columns(X).Caption)) = 3 Then
                                 DTd0.DataBindings.Add("Text", DsPRINT, DsPRINT.Tables(0).ToString & "." & DsPRINT.Tables(0).Columns(c).Caption)
-                                DirectCast(DTd0, XRLabel).Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
-                                DirectCast(DTd0, XRLabel).Summary.Running = SummaryRunning.Group
-                                DirectCast(DTd0, XRLabel).Summary.FormatString = "{0:0.00}"
+                                DTd0.Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
+                                DTd0.Summary.Running = SummaryRunning.Group
+                                DTd0.Summary.FormatString = "{0:0.00}"
                                 DTd0.TextAlignment = TextAlignment.MiddleRight
                             ElseIf Val(DosDs.Tables(0).Rows(1).Item(DosDs.Tables(0).Columns(X).Caption)) = 4 Then
                                 DTd0.DataBindings.Add("Text", DsPRINT, DsPRINT.Tables(0).ToString & "." & DsPRINT.Tables(0).Columns(c).Caption)
-                                DirectCast(DTd0, XRLabel).Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
-                                DirectCast(DTd0, XRLabel).Summary.Running = SummaryRunning.Group
-                                DirectCast(DTd0, XRLabel).Summary.FormatString = "{0:0.000}"
+                                DTd0.Summary.Func = DevExpress.XtraReports.UI.SummaryFunc.Sum
+                                DTd0.Summary.Running = SummaryRunning.Group
+                                DTd0.Summary.FormatString = "{0:0.000}"
                                 DTd0.TextAlignment = TextAlignment.MiddleRight
                             End If
                         End If

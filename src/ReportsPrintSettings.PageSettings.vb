@@ -64,7 +64,7 @@ Partial Public Class ReportsPrintSettings
                     ' 780 is the fixed detail table width set in LoadDosDetail, at 10 units
                     ' per character: a Tlength of 78 gives 780 and passes, 79 gives 790 and is
                     ' rejected.
-                    If Val((Me.Tlength * 10)) > 780 Then
+                    If Me.Tlength * 10 > 780 Then
                         DevExpress.XtraEditors.XtraMessageBox.Show("Width Exceeds the limit (MaxLimit:78)", Me.MsgHeader, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                         Return
                     End If
@@ -110,10 +110,10 @@ Partial Public Class ReportsPrintSettings
 
                 ' If several printer papers share the name, the last one sets PaperKind. If
                 ' none matches, PaperKind keeps its previous value.
-                For Each pS As System.Drawing.Printing.PaperSize In printerSettings.PaperSizes
-                    If pS.PaperName = sPaperKind Then
-                        Rep.PaperName = pS.PaperName
-                        Rep.PaperKind = pS.Kind
+                For Each Paper As System.Drawing.Printing.PaperSize In printerSettings.PaperSizes
+                    If Paper.PaperName = sPaperKind Then
+                        Rep.PaperName = Paper.PaperName
+                        Rep.PaperKind = Paper.Kind
 
                     End If
                 Next
@@ -176,11 +176,8 @@ Partial Public Class ReportsPrintSettings
     ''' code, so the table needs at least two rows.
     ''' </summary>
     Private Sub LoadDosDetail(ByVal detail As DetailBand)
-        Dim TotWidth As Integer = 5
         Dim j, k As Integer
-        Dim rowHeight As Integer = 1
         Dim repTable As XRTable
-        Dim total As Integer = 0
 
         repTable = New XRTable
         Try
@@ -219,7 +216,6 @@ Partial Public Class ReportsPrintSettings
 
                         cell.Borders = BorderSide.Left + BorderSide.Right
                         cell.CanGrow = False
-                        total += cell.Width
                         row.Cells.Add(cell)
                     End If
 
