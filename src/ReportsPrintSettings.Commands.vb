@@ -141,12 +141,11 @@ AddParam:
             tmpsettingNo = Val(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value)
             Dim tmpSettingName As String
             tmpSettingName = SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text
-            Dim cmd As IDbCommand = GetCommand()
-            Dim DS As New DataSet
+            Dim DS As DataSet
             ' Single quotes in selectmode are doubled so the value stays inside its SQL string
             ' literal.
             DS = GetDataSet4Query("Select * from reportssprintsettingscustomized Where Reportid = " & tmpReportid & " and selectmode='" & Replace(selectmode, "'", "''") & "' And SettingNo = " & tmpsettingNo, UserCon, Nothing)
-            Dim DsDesign As New DataSet
+            Dim DsDesign As DataSet
             DsDesign = GetDataSet4Query("Select * from reportsPrintDesignCustomized Where Reportid = " & tmpReportid & " and selectmode='" & Replace(selectmode, "'", "''") & "' And SettingNo = " & tmpsettingNo, UserCon, Nothing)
             ' The design is read before the settings check, but both must have at least one row
             ' before anything is written.
@@ -252,7 +251,7 @@ AddParam:
         End Try
     End Function
     Private Sub LoadSettingName(Optional ByVal IsloadFromReport As Boolean = False)
-        Dim defValue As Object = -1
+        Dim DefaultRow As Object = -1
         Dim conn As IDbConnection = Nothing
         Try
             conn = GetConnection()
@@ -278,9 +277,8 @@ AddParam:
                     For i As Integer = 0 To ds.Tables(0).Rows.Count - 1
                         SettingValues(i) = ds.Tables(0).Rows(i)("printname")
                         SettingData(i) = ds.Tables(0).Rows(i)("SettingNo")
-                        ' defValue is a row index, not a setting number. If several rows are
-                        ' flagged "1", the last one wins.
-                        If ds.Tables(0).Rows(i)("setasdefault") = "1" Then defValue = i
+                        ' If several rows are flagged "1", the last one wins.
+                        If ds.Tables(0).Rows(i)("setasdefault") = "1" Then DefaultRow = i
                     Next
                 End If
             End If
@@ -295,9 +293,9 @@ AddParam:
             ' The default setting, or "Add New" when none is flagged, is selected only when
             ' loading from the report. Otherwise the current cell value is left as it is.
             If IsloadFromReport Then
-                If defValue <> -1 Then
-                    SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value = ds.Tables(0).Rows(defValue)("SettingNo")
-                    SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Tag = ds.Tables(0).Rows(defValue)("SettingNo")
+                If DefaultRow <> -1 Then
+                    SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value = ds.Tables(0).Rows(DefaultRow)("SettingNo")
+                    SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Tag = ds.Tables(0).Rows(DefaultRow)("SettingNo")
                 Else
                     SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value = 0
                     SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Tag = 0

@@ -56,10 +56,7 @@ Partial Public Class ReportsPrintSettings
 
                 Dim par As MyParameter
                 For Each par In ReportParams
-                    Dim Param As IDbDataParameter
-                    Param = Util.GetParameter
-                    Param.ParameterName = par.ParameterName
-                    If Param.ParameterName = "@Date" Then par.parameterValue = DBNull.Value
+                    If par.ParameterName = "@Date" Then par.parameterValue = DBNull.Value
                 Next
             End If
             DsPRINT = Util.GetDataSet4SP(sProcedureName, ReportParams, Util.UserCon, Nothing)
@@ -92,12 +89,11 @@ Partial Public Class ReportsPrintSettings
         Try
             Dim PrintName As String = sprImportDos.ActiveSheet.Cells(0, 1).Text
             rptaction = New Fennoren.DShopaid.Data4Sql.ReportAction("Reportid = " & Reportid & " and selectmode='" & Replace(selectmode, "'", "''") & "'", Util.UserCon, Nothing, False)
-            Dim ds As New DataSet
+            Dim ds As DataSet
             ds = Util.GetDataSet4Query("select distinct reportheadername,printcolumnname,columnlength,columndatatype,PrintLastTotal,GroupedColumn from reportprintinfo where reportid=" & _
             Reportid & " and Printid=" & rptaction.PrintId & " and PrintName='" & Replace(PrintName, "'", "''") & "'", Nothing)
             ' The customized table is read only when the standard table has no matching layout.
             If ds.Tables(0).Rows.Count = 0 Then
-                ds = New DataSet
                 ds = Util.GetDataSet4Query("select distinct reportheadername,printcolumnname,columnlength,columndatatype,PrintLastTotal,GroupedColumn from reportprintinfocustomized where reportid=" & _
               Reportid & " and Printid=" & rptaction.PrintId & " and PrintName='" & Replace(PrintName, "'", "''") & "'", Nothing)
             End If
@@ -174,7 +170,7 @@ Partial Public Class ReportsPrintSettings
             ' Union drops identical rows, so a layout stored in both tables with the same name and
             ' Printid is listed once.
             sqlstr = sqlstr + " union select Reportid,PrintName,Printid from reportprintinfocustomized where reportid=" & Reportid & " and Printid=" & rptaction.PrintId
-            Dim ds As New DataSet
+            Dim ds As DataSet
             ds = Util.GetDataSet4Query(sqlstr, Nothing)
             If ds.Tables(0).Rows.Count > 0 Then
                 Dim strSettingName(ds.Tables(0).Rows.Count - 1) As String
@@ -202,13 +198,12 @@ Partial Public Class ReportsPrintSettings
                 Exit Sub
             End If
             If subtotalexists Then
-                sqlstr = ""
                 sqlstr = "select Reportid,PrintName,reportheadername,GroupedColumn,Printid from reportprintinfo where reportid=" & Reportid & " and Printid=" & _
                 rptaction.PrintId & " and PrintName='" & Replace(sprImportDos.ActiveSheet.Cells(0, 1).Text, "'", "''") & "'"
                 sqlstr = sqlstr + " union select Reportid,PrintName,reportheadername,GroupedColumn,Printid from reportprintinfocustomized where reportid=" & Reportid & " and Printid=" & _
             rptaction.PrintId & " and PrintName='" & Replace(sprImportDos.ActiveSheet.Cells(0, 1).Text, "'", "''") & "'"
 
-                Dim ds1 As New DataSet
+                Dim ds1 As DataSet
                 ds1 = Util.GetDataSet4Query(sqlstr, Nothing)
                 sprGrp.ActiveSheet.RowCount = 0
                 ' The group list is filled only when exactly one row matches; if the two tables
@@ -314,7 +309,6 @@ Partial Public Class ReportsPrintSettings
             pd = New PrintDocument()
             pg = pd.DefaultPageSettings
             ps = pg.PrinterSettings
-            Dim flag As Boolean
             Dim papername As String = spPageSettings.ActiveSheet.Cells(ROW_PAPER_KIND, 1).Text
             ' The size cells are unlocked first, so an unknown paper name leaves them editable; a
             ' match locks them again.
@@ -329,7 +323,6 @@ Partial Public Class ReportsPrintSettings
                     spPageSettings.ActiveSheet.Cells(ROW_PAPER_WIDTH, 1).Text = p.Width / 100
                     spPageSettings.ActiveSheet.Cells(ROW_PAPER_HEIGHT, 1).Locked = True
                     spPageSettings.ActiveSheet.Cells(ROW_PAPER_WIDTH, 1).Locked = True
-                    flag = True
                     Exit For
                 End If
             Next

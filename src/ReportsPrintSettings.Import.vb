@@ -50,22 +50,19 @@ Partial Public Class ReportsPrintSettings
         Dim ObjDa As IDbDataAdapter
         Dim ObjCb As System.Data.Common.DbCommandBuilder
         Dim Dsgn As DataSet
-        Dim cnt As Short
+        Dim FileRow As Short
         Dim counter As Short
         Dim Con As IDbConnection
         Dim trn As IDbTransaction
         Dim SettingNo As Integer
         Dim ImportReportID As Integer
-        Dim ID, SettingName, Selector, TableName As String
+        Dim SettingName, TableName As String
         Dim lstSetting As Data4Sql.ReportsSetting
         Try
             Try
                 ' The Tag of row 2 holds the report id set by SelectImportFile; Val yields 0 if it
-                ' is empty. Row 3 shows the setting name read from the file, and row 4 is the name
-                ' to save under.
+                ' is empty. Row 4 is the name to save under.
                 ImportReportID = Val(SpImport.ActiveSheet.Cells(ROW_IMP_MODULE, 1).Tag)
-                ID = SpImport.ActiveSheet.Cells(ROW_IMP_MODULE, 1).Text
-                Selector = SpImport.ActiveSheet.Cells(ROW_IMP_SETTING, 1).Text
                 SettingName = SpImport.ActiveSheet.Cells(ROW_IMP_SAVEAS, 1).Text
                 ' An empty name stops here, before any connection is opened.
                 If SettingName = "" Then
@@ -92,7 +89,7 @@ Partial Public Class ReportsPrintSettings
                     trn = .BeginTransaction
                 End With
 
-                Dim dsExists As New DataSet
+                Dim dsExists As DataSet
                 ' The duplicate check runs on the same connection and transaction as the later
                 ' deletes and inserts. Single quotes in the name are doubled for the SQL literal.
                 dsExists = Fennoren.Win.DShopaid.Helper.Util.GetDataSet4Query("Select * From reportssprintsettingscustomized" & _
@@ -134,9 +131,9 @@ Partial Public Class ReportsPrintSettings
                 ' number computed for this import.
                 For counter = 1 To 2
                     If counter = 1 Then
-                        cnt = ROW_IMP_FILE1
+                        FileRow = ROW_IMP_FILE1
                     Else
-                        cnt = ROW_IMP_FILE2
+                        FileRow = ROW_IMP_FILE2
                     End If
                     If counter = 1 Then
                         TableName = "reportssprintsettingscustomized"
@@ -159,7 +156,7 @@ Partial Public Class ReportsPrintSettings
                     ObjDa.SelectCommand = ObjCmd
                     ObjDa.Fill(Dsgn)
 
-                    Dsgn.ReadXml(SpImport.ActiveSheet.Cells(cnt, 1).Tag)
+                    Dsgn.ReadXml(SpImport.ActiveSheet.Cells(FileRow, 1).Tag)
                     If counter = 1 Then
                         Dim objrpSettings As Data4Sql.reportssprintsettingsCustomized = _
                         New Data4Sql.reportssprintsettingsCustomized(Con, trn)
@@ -215,9 +212,9 @@ Partial Public Class ReportsPrintSettings
     ''' </summary>
     Private Sub SelectImportFile()
         Dim FileSelected As FolderBrowserDialog
-        Dim DFP, ExtFileName, BasePath As String
+        Dim SettingFilePath, DesignFilePath, BasePath As String
         Dim Ds1, Ds2 As DataSet
-        Dim SetNO, SetNoNew, SettingName As Object
+        Dim SettingFileSetNo, DesignFileSetNo, SettingName As Object
         Dim FileReportID As Integer
         Dim objReportSetting As Data4Sql.ReportsSetting
         Try
@@ -241,11 +238,11 @@ Partial Public Class ReportsPrintSettings
                 strFileName = Arr(UBound(Arr))
                 If strFileName <> "" Then
                     LastImportFilePath = BasePath
-                    DFP = BasePath & "\" & "1-" & strFileName & ".Txt"
-                    ExtFileName = BasePath & "\" & "2-" & strFileName & ".Txt"
+                    SettingFilePath = BasePath & "\" & "1-" & strFileName & ".Txt"
+                    DesignFilePath = BasePath & "\" & "2-" & strFileName & ".Txt"
 
                     ' Both files must exist; if either is missing the sheet is cleared.
-                    If Not File.Exists(DFP) = True Or Not File.Exists(ExtFileName) = True Then
+                    If Not File.Exists(SettingFilePath) = True Or Not File.Exists(DesignFilePath) = True Then
                         XtraMessageBox.Show("Importable Files Doesn't Exist In The Selected Folder", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         ClearImportSpread()
                         Exit Sub
@@ -255,8 +252,8 @@ Partial Public Class ReportsPrintSettings
                         .Cells(ROW_IMP_FILE2, 1).Text = "2-" & strFileName & ".Txt"
                         ' The Tags keep the full paths, which ImportSelectedFile reads back when
                         ' it inserts the rows.
-                        .Cells(ROW_IMP_FILE1, 1).Tag = DFP
-                        .Cells(ROW_IMP_FILE2, 1).Tag = ExtFileName
+                        .Cells(ROW_IMP_FILE1, 1).Tag = SettingFilePath
+                        .Cells(ROW_IMP_FILE2, 1).Tag = DesignFilePath
 
                         If Not Ds1 Is Nothing Then Ds1.Dispose()
                         Ds1 = New DataSet("ReportssPrintSettings")
@@ -265,15 +262,15 @@ Partial Public Class ReportsPrintSettings
                         ' Only the first row of each file is read.
                         FileReportID = Ds1.Tables(0).Rows(0).Item("reportid").ToString
                         SettingName = Ds1.Tables(0).Rows(0).Item("Settingname").ToString
-                        SetNO = Ds1.Tables(0).Rows(0).Item("SettingNo").ToString
+                        SettingFileSetNo = Ds1.Tables(0).Rows(0).Item("SettingNo").ToString
                         If Not Ds2 Is Nothing Then Ds1.Dispose()
                         Ds2 = New DataSet("ReportsPrintDesign")
                         Ds2.ReadXml(.Cells(ROW_IMP_FILE2, 1).Tag)
-                        SetNoNew = Ds2.Tables(0).Rows(0).Item("SettingNo").ToString
+                        DesignFileSetNo = Ds2.Tables(0).Rows(0).Item("SettingNo").ToString
 
                         ' Both files must carry the same SettingNo, compared as text, or they
                         ' belong to different settings.
-                        If SetNO <> SetNoNew Then
+                        If SettingFileSetNo <> DesignFileSetNo Then
                             XtraMessageBox.Show("Cann't Import File" & vbNewLine & _
                             "The Files Of This Folder Are From Different Settings")
                             ClearImportSpread()
@@ -374,36 +371,33 @@ Partial Public Class ReportsPrintSettings
             ' The group list is shown only when subtotals exist; otherwise it and its label are
             ' hidden.
             If subtotalexists = True Then
-                Dim readData1() As String, querystr2 As String, strary() As String
+                Dim strcol() As String, sqlstr As String, strGroupcol() As String
                 Dim i As Integer, ds As DataSet
 
                 sprGrp.ActiveSheet.RowCount = 0
-                querystr2 = ""
-                querystr2 = "select Reportid,PrintName,reportheadername,GroupedColumn,Printid from reportprintinfo where reportid=" & Reportid & " and Printid=" & rptaction.PrintId & " and PrintName='" & Replace(sprImportDos.ActiveSheet.Cells(0, 1).Text, "'", "''") & "'"
+                sqlstr = "select Reportid,PrintName,reportheadername,GroupedColumn,Printid from reportprintinfo where reportid=" & Reportid & " and Printid=" & rptaction.PrintId & " and PrintName='" & Replace(sprImportDos.ActiveSheet.Cells(0, 1).Text, "'", "''") & "'"
                 ' The union covers both the standard and the customized print info. Exactly one
                 ' resulting row is required, otherwise the group list is left empty.
-                querystr2 = querystr2 & " union select Reportid,PrintName,reportheadername,GroupedColumn,Printid from reportprintinfocustomized where reportid=" & Reportid & " and Printid=" & rptaction.PrintId & " and PrintName='" & Replace(sprImportDos.ActiveSheet.Cells(0, 1).Text, "'", "''") & "'"
+                sqlstr = sqlstr & " union select Reportid,PrintName,reportheadername,GroupedColumn,Printid from reportprintinfocustomized where reportid=" & Reportid & " and Printid=" & rptaction.PrintId & " and PrintName='" & Replace(sprImportDos.ActiveSheet.Cells(0, 1).Text, "'", "''") & "'"
 
-                ds = New DataSet
-
-                ds = Fennoren.Win.DShopaid.Helper.Util.GetDataSet4Query(querystr2, Nothing)
+                ds = Fennoren.Win.DShopaid.Helper.Util.GetDataSet4Query(sqlstr, Nothing)
                 If ds.Tables(0).Rows.Count = 1 Then
                     ' reportheadername and GroupedColumn are parallel "|" lists, and a header is
                     ' listed only where its flag is "1". For example, "Item|Qty|Amount" with
                     ' "1|0|1" lists Item and Amount, unchecked. A null GroupedColumn lists
                     ' nothing, and headers beyond the last flag are skipped.
-                    readData1 = Split(ds.Tables(0).Rows(0).Item("reportheadername"), "|")
+                    strcol = Split(ds.Tables(0).Rows(0).Item("reportheadername"), "|")
                     If Not IsDBNull(ds.Tables(0).Rows(0).Item("GroupedColumn")) Then
-                        strary = Split(ds.Tables(0).Rows(0).Item("GroupedColumn"), "|")
+                        strGroupcol = Split(ds.Tables(0).Rows(0).Item("GroupedColumn"), "|")
                     End If
-                    For i = 0 To UBound(readData1)
-                        If Not strary Is Nothing Then
-                            If i <= UBound(strary) Then
+                    For i = 0 To UBound(strcol)
+                        If Not strGroupcol Is Nothing Then
+                            If i <= UBound(strGroupcol) Then
                                 Try
-                                    If strary(i) = "1" Then
+                                    If strGroupcol(i) = "1" Then
                                         sprGrp.ActiveSheet.RowCount += 1
                                         sprGrp.ActiveSheet.Cells(sprGrp.ActiveSheet.RowCount - 1, 0).Value = False
-                                        sprGrp.ActiveSheet.Cells(sprGrp.ActiveSheet.RowCount - 1, 1).Value = readData1(i)
+                                        sprGrp.ActiveSheet.Cells(sprGrp.ActiveSheet.RowCount - 1, 1).Value = strcol(i)
                                     End If
                                 Catch EX As Exception
                                 End Try

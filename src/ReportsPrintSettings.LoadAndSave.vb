@@ -22,7 +22,7 @@ Partial Public Class ReportsPrintSettings
         ' Loads the Settings From the database
         Try
             Dim Reportid As Integer
-            Dim Isdefault As Short = 0
+            Dim SettingNo As Short = 0
             Dim RptPrint As Data4Sql.reportsprintdesign
             Dim RptSettingPrint As Data4Sql.reportsprintdesignCustomized
             Dim SettingDetails As Object
@@ -33,10 +33,10 @@ Partial Public Class ReportsPrintSettings
             End If
             ' The report id is kept in the cell Tag, not in its text.
             Reportid = Val(SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag)
-            Isdefault = CShort(Val(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value))
+            SettingNo = CShort(Val(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value))
             settingname = Trim(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text)
             ' A zero value in the setting cell means no stored setting is chosen.
-            If Isdefault = 0 Then ' As no settings exists, initialize all the values as default
+            If SettingNo = 0 Then ' As no settings exists, initialize all the values as default
                 InitializeAll(False)
             Else
                 Try
@@ -86,23 +86,23 @@ Partial Public Class ReportsPrintSettings
     End Sub
 
     ''' <summary>
-    ''' RptPrint is late bound, so both setting record types can be passed. Each must expose the
-    ''' three header and three footer message fields.
+    ''' SettingRecord is late bound, so both setting record types can be passed. Each must expose
+    ''' the three header and three footer message fields.
     ''' </summary>
-    Private Sub SetMessages(ByVal RptPrint As Object)
+    Private Sub SetMessages(ByVal SettingRecord As Object)
         'Deswscription: gets the header and footer message details
         Dim spHead As FarPoint.Win.Spread.SheetView
         Dim spFoot As FarPoint.Win.Spread.SheetView
         Try
             spHead = SpHeaderMessage.ActiveSheet
-            spHead.Cells(0, COL_MESSAGE).Text = RptPrint.headermessage1
-            spHead.Cells(1, COL_MESSAGE).Text = RptPrint.headermessage2
-            spHead.Cells(2, COL_MESSAGE).Text = RptPrint.headermessage3
+            spHead.Cells(0, COL_MESSAGE).Text = SettingRecord.headermessage1
+            spHead.Cells(1, COL_MESSAGE).Text = SettingRecord.headermessage2
+            spHead.Cells(2, COL_MESSAGE).Text = SettingRecord.headermessage3
             spHead = Nothing
             spFoot = SpFooterMessage.ActiveSheet
-            spFoot.Cells(0, COL_MESSAGE).Text = RptPrint.footermessage1
-            spFoot.Cells(1, COL_MESSAGE).Text = RptPrint.footermessage2
-            spFoot.Cells(2, COL_MESSAGE).Text = RptPrint.footermessage3
+            spFoot.Cells(0, COL_MESSAGE).Text = SettingRecord.footermessage1
+            spFoot.Cells(1, COL_MESSAGE).Text = SettingRecord.footermessage2
+            spFoot.Cells(2, COL_MESSAGE).Text = SettingRecord.footermessage3
             spFoot = Nothing
         Catch ex As Exception
             DevExpress.XtraEditors.XtraMessageBox.Show(Util.FormatErrorMessage(ex, ErrorMsgFormat.Detailed), MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -111,12 +111,10 @@ Partial Public Class ReportsPrintSettings
     Private Sub DisplaySettingsFromReport()
         'Description: Displays The Details of report print setting entered by the user
         Dim spPage As FarPoint.Win.Spread.SheetView
-        Dim PrintPaper As System.Drawing.Printing.PaperKind
         Dim Detail As DevExpress.XtraReports.UI.DetailBand
         Dim memsize As String
         Try
-            PrintPaper = Rep.PaperKind
-            Me.spPageSettings.ActiveSheet.Cells(ROW_PAPER_KIND, 1).Text = PrintPaper.ToString
+            Me.spPageSettings.ActiveSheet.Cells(ROW_PAPER_KIND, 1).Text = Rep.PaperKind.ToString
 
             ' Only a Custom paper kind shows the size stored in the report. Named kinds get their
             ' size from LoadPaperHeightAndWidth.
@@ -153,7 +151,7 @@ Partial Public Class ReportsPrintSettings
     ''' </summary>
     Private Sub SaveSetting(ByVal IsSaveAs As Boolean, Optional ByVal IsDosSetting As Boolean = False)
         'Description: Saves the Report Settings
-        Dim stpsr As System.Data.IDbTransaction
+        Dim Trans As System.Data.IDbTransaction
         Dim Con As System.Data.IDbConnection
         Dim ds As DataSet
         Dim newsetting As Boolean = False
@@ -162,7 +160,6 @@ Partial Public Class ReportsPrintSettings
         Dim SettingDetails As Data4Sql.reportssprintsettingsCustomized
         Dim RptSettingDesign As Object
         Dim SettingName As String
-        Dim sb As StringBuilder
         Try
             ' A zero id means no report has been chosen yet.
             Reportid = Val(SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag)
@@ -185,7 +182,7 @@ Partial Public Class ReportsPrintSettings
 
                 ' "Add New" is the placeholder entry of the setting list and cannot be saved as a
                 ' name.
-                If Trim(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text = "") Or Trim(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text) = "Add New" Then
+                If SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text = "" Or Trim(SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text) = "Add New" Then
                     DevExpress.XtraEditors.XtraMessageBox.Show("Enter the Setting Name to Save", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     SpModule.ActiveSheet.SetActiveCell(ROW_SETTING, COL_SETTING)
                     SpModule.Focus()
@@ -219,7 +216,7 @@ Partial Public Class ReportsPrintSettings
 
             Con = Util.GetConnection
             Con.Open()
-            stpsr = Con.BeginTransaction
+            Trans = Con.BeginTransaction
             ' The lookup throws NotFoundException when no row matches. If it returns, the name is
             ' taken, and the transaction is rolled back before leaving.
             If SettingNo = 0 Then ' Check whether setting name already exists or not
@@ -229,12 +226,11 @@ Partial Public Class ReportsPrintSettings
                     DevExpress.XtraEditors.XtraMessageBox.Show(SettingName & " is Already Exists", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     SpModule.ActiveSheet.SetActiveCell(ROW_SETTING, COL_SETTING)
                     SpModule.Focus()
-                    stpsr.Rollback()
+                    Trans.Rollback()
                     Con.Close()
                     Exit Sub
                 Catch ex2 As reportssprintsettingsCustomizedNotFoundException
                     newsetting = True ' No Setting By the Same Name Was Found
-                    ds = New DataSet
                     ds = Util.GetDataSet4Query("Select * From reportaction Where Reportid = " & Reportid & " and selectmode='" & SqlText(selectmode) & "'", Util.UserCon, Nothing)
                     If ds.Tables(0).Rows.Count = 0 Then
                         subtotalexists = False
@@ -249,22 +245,22 @@ Partial Public Class ReportsPrintSettings
 
             If SettingNo = 0 Then
                 If UCase(SettingName) <> "DEFAULT" Then
-                    SettingDetails = New Data4Sql.reportssprintsettingsCustomized(Con, stpsr)
-                    RptSettingDesign = New Data4Sql.reportsprintdesignCustomized(Con, stpsr)
+                    SettingDetails = New Data4Sql.reportssprintsettingsCustomized(Con, Trans)
+                    RptSettingDesign = New Data4Sql.reportsprintdesignCustomized(Con, Trans)
                     ' The new number is one past the highest number for this report and
                     ' selectmode, e.g. a last number of 4 gives 5. It is read inside the
                     ' transaction.
-                    SettingNo = Data4Sql.reportssprintsettingsCustomized.GetLastSettingNo(Val(SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag), selectmode, Con, stpsr) + 1
+                    SettingNo = Data4Sql.reportssprintsettingsCustomized.GetLastSettingNo(Val(SpModule.ActiveSheet.Cells(ROW_MODULE, COL_MODULE).Tag), selectmode, Con, Trans) + 1
                 End If
             Else
                 If UCase(SettingName) <> "DEFAULT" Then
-                    SettingDetails = New Data4Sql.reportssprintsettingsCustomized("SettingNo=" & SettingNo & " And Reportid=" & Reportid & " And Selectmode='" & SqlText(selectmode) & "'", Con, stpsr, False)
-                    RptSettingDesign = New Data4Sql.reportsprintdesignCustomized("SettingNo=" & SettingNo & " And Reportid=" & Reportid & " And Selectmode='" & SqlText(selectmode) & "'", Con, stpsr, False)
+                    SettingDetails = New Data4Sql.reportssprintsettingsCustomized("SettingNo=" & SettingNo & " And Reportid=" & Reportid & " And Selectmode='" & SqlText(selectmode) & "'", Con, Trans, False)
+                    RptSettingDesign = New Data4Sql.reportsprintdesignCustomized("SettingNo=" & SettingNo & " And Reportid=" & Reportid & " And Selectmode='" & SqlText(selectmode) & "'", Con, Trans, False)
                 End If
             End If
             SettingDetails.settingno = SettingNo
             SettingDetails.settingname = SettingName
-            SettingDetails.reportid = CInt(Reportid)
+            SettingDetails.reportid = Reportid
             SettingDetails.selectmode = selectmode
             SettingDetails.headermessage1 = SpHeaderMessage.ActiveSheet.Cells(0, COL_MESSAGE).Text
             SettingDetails.headermessage2 = SpHeaderMessage.ActiveSheet.Cells(1, COL_MESSAGE).Text
@@ -282,11 +278,11 @@ Partial Public Class ReportsPrintSettings
             ' order leaves at most one default per report and selectmode in the table.
             If chkDefault.Checked = True Then
                 If UCase(SettingName) = "DEFAULT" Then
-                    Util.Update("REPORTSSPRINTSETTINGS", "IsDefault=0", Con, stpsr, "Selectmode='" & SqlText(selectmode) & "' And Reportid=" & Reportid, Nothing)
-                    Util.Update("REPORTSSPRINTSETTINGS", "IsDefault=1", Con, stpsr, "SettingNo=" & SettingNo & " And Reportid=" & Reportid & " and Selectmode='" & SqlText(selectmode) & "'", Nothing)
+                    Util.Update("REPORTSSPRINTSETTINGS", "IsDefault=0", Con, Trans, "Selectmode='" & SqlText(selectmode) & "' And Reportid=" & Reportid, Nothing)
+                    Util.Update("REPORTSSPRINTSETTINGS", "IsDefault=1", Con, Trans, "SettingNo=" & SettingNo & " And Reportid=" & Reportid & " and Selectmode='" & SqlText(selectmode) & "'", Nothing)
                 Else
-                    Util.Update("REPORTSSPRINTSETTINGSCustomized", "IsDefault=0", Con, stpsr, "Selectmode='" & SqlText(selectmode) & "' And Reportid=" & Reportid, Nothing)
-                    Util.Update("REPORTSSPRINTSETTINGSCustomized", "IsDefault=1", Con, stpsr, "SettingNo='" & SettingNo & "' And Reportid=" & Reportid & " and Selectmode='" & SqlText(selectmode) & "'", Nothing)
+                    Util.Update("REPORTSSPRINTSETTINGSCustomized", "IsDefault=0", Con, Trans, "Selectmode='" & SqlText(selectmode) & "' And Reportid=" & Reportid, Nothing)
+                    Util.Update("REPORTSSPRINTSETTINGSCustomized", "IsDefault=1", Con, Trans, "SettingNo='" & SettingNo & "' And Reportid=" & Reportid & " and Selectmode='" & SqlText(selectmode) & "'", Nothing)
                 End If
             End If
             SaveSettingsToReport(newsetting, IsDosSetting)
@@ -294,7 +290,7 @@ Partial Public Class ReportsPrintSettings
             ' A new DOS setting that failed validation, or whose Tlength times 10 exceeds 780
             ' (e.g. 79 gives 790), saves no layout. This branch does not commit, and the setting
             ' cell returns to "Add New", which the reload below keeps.
-            If newsetting And IsDosSetting AndAlso ((isvalidsetting = False) Or (Val(Tlength * MAX_DETAIL_ROWS_DISPLAY) > 780)) Then
+            If newsetting And IsDosSetting AndAlso ((isvalidsetting = False) Or (Tlength * 10 > 780)) Then
                 SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Value = 0
                 SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Tag = 0
                 SpModule.ActiveSheet.Cells(ROW_SETTING, COL_SETTING).Text = "Add New"
@@ -315,22 +311,19 @@ Partial Public Class ReportsPrintSettings
                 End Try
                 Rep.DataSource = Nothing
                 Rep.SaveLayout(ms)
-                Dim bytes(ms.Length) As Byte
-                bytes = ms.ToArray()
+                Dim bytes As Byte() = ms.ToArray()
                 encoding = New System.Text.UTF8Encoding
-                sb = New StringBuilder
-                sb.Append(encoding.GetString(bytes))
                 RptSettingDesign.reportid = Reportid
                 RptSettingDesign.selectmode = selectmode
-                RptSettingDesign.Design = sb.ToString
+                RptSettingDesign.Design = encoding.GetString(bytes)
                 RptSettingDesign.Update()
                 ' The commit comes only after both the setting row and the design row are updated,
                 ' so either both are stored or neither.
-                stpsr.Commit()
+                Trans.Commit()
                 DevExpress.XtraEditors.XtraMessageBox.Show("Settings have been saved successfully", MsgHeader, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
             Con.Close()
-            stpsr = Nothing
+            Trans = Nothing
             Con = Nothing
             ' Reloads the setting list and selects the saved setting, or "Add New" when nothing was
             ' saved. It then raises the close-up handler so the dialog reloads the setting as if
@@ -343,9 +336,9 @@ Partial Public Class ReportsPrintSettings
         Catch ex As Exception
             ' The transaction and connection are only released here if they were opened before the
             ' failure.
-            If Not stpsr Is Nothing Then
-                stpsr.Rollback()
-                stpsr = Nothing
+            If Not Trans Is Nothing Then
+                Trans.Rollback()
+                Trans = Nothing
             End If
             If Not Con Is Nothing Then
                 Con.Close()
