@@ -1,7 +1,7 @@
 Imports Fennoren.Win.Dshopaid.WindowsReportDesigner
 Imports FarPoint.Win.Spread
 
-''' <summary>Job 12: a setting built from the report's DOS layout.</summary>
+''' <summary>A setting built from the report's DOS layout.</summary>
 Public Class DosImportTests
     Inherits WindowFixture
 

@@ -3,7 +3,7 @@ Imports Fennoren.DShopaid.Data4Sql
 Imports FarPoint.Win.Spread
 Imports DevExpress.XtraReports.UI
 
-''' <summary>Jobs 14 and 16: printing from a saved setting as a report screen calls it, and its report branches.</summary>
+''' <summary>Printing from a saved setting as a report screen calls it, and its report branches.</summary>
 Public Class FromSettingsTests
     Private ReadOnly Params As New MyParameterCollection
 

@@ -4,7 +4,7 @@ Imports FarPoint.Win.Spread
 Imports DevExpress.XtraReports.UI
 Imports DevExpress.XtraReports.UserDesigner
 
-''' <summary>Jobs 7 and 15: preview and the rules printing rests on.</summary>
+''' <summary>Preview and the rules printing rests on.</summary>
 Public Class PrintTests
     Inherits WindowFixture
 

@@ -2,7 +2,7 @@ Imports Fennoren.Win.Dshopaid.WindowsReportDesigner
 Imports FarPoint.Win.Spread
 Imports DevExpress.XtraReports.UserDesigner
 
-''' <summary>Jobs 5, 6 and 8: Save, Save As, and Save in the designer.</summary>
+''' <summary>Save, Save As, and Save in the designer.</summary>
 Public Class SaveTests
     Inherits WindowFixture
 

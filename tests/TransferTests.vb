@@ -1,7 +1,7 @@
 Imports Fennoren.Win.Dshopaid.WindowsReportDesigner
 Imports FarPoint.Win.Spread
 
-''' <summary>Jobs 9, 10 and 11: Export, Import and Delete of a setting.</summary>
+''' <summary>Export, Import and Delete of a setting.</summary>
 Public Class TransferTests
     Inherits WindowFixture
 

@@ -67,7 +67,7 @@ Public MustInherit Class WindowFixture
     End Sub
 End Class
 
-''' <summary>Jobs 1 to 4 and 13: start, Windows Print, choosing settings and papers, exit.</summary>
+''' <summary>Start, Windows Print, choosing settings and papers, exit.</summary>
 Public Class WindowTests
     Inherits WindowFixture
 
